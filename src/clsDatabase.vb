@@ -315,7 +315,7 @@ Public MustInherit Class clsDatabase
         ReDim a_returnArray(count - 1, nColCount - 1)
         For nRow As Integer = 0 To count - 1
           For nCol = 0 To nColCount - 1
-            a_returnArray(nRow, nCol) = dr(nRow, nCol)
+            a_returnArray(nRow, nCol) = dr.Item(nRow, nCol)
           Next
         Next
       Else

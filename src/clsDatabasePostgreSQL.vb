@@ -165,15 +165,7 @@ Partial Public Class clsDatabasePostgreSQL
 
                 pgException = CType(a_exception, Npgsql.NpgsqlException)
 
-                m_errorMessage = ""
-                For i = 0 To pgException.Errors.Count - 1
-                    ' The "[Error n]" prefix is added only when there are several errors, so a
-                    ' single error reads as the bare message.
-                    If pgException.Errors.Count > 1 Then
-                        m_errorMessage = m_errorMessage & "[Error " & (i + 1).ToString() & "]" & vbNewLine
-                    End If
-                    m_errorMessage &= pgException.Errors.Item(i).ToString()
-                Next
+                m_errorMessage = pgException.Message
 
                 m_nativeDBError = -99
                 ' Npgsql messages of the form "ERROR: 123: text" yield 123. Index 7 is the length

@@ -140,6 +140,18 @@ Public Class clsDatabaseSQLite
     End Try
   End Function
 
+  ''' <summary>
+  ''' A command on this connection, in its open transaction, with a_values bound in order to the
+  ''' parameters @p0, @p1, ... of a_sql.
+  ''' </summary>
+  Public Function CreateCommand(ByVal a_sql As String, ByVal ParamArray a_values() As Object) As SQLiteCommand
+    Dim l_command As New SQLiteCommand(a_sql, m_dbConnection, m_dbTransaction)
+    For i As Integer = 0 To a_values.Length - 1
+      l_command.Parameters.AddWithValue("@p" & i.ToString, a_values(i))
+    Next
+    Return l_command
+  End Function
+
   Public WriteOnly Property SqlitePassword() As String
     Set(ByVal value As String)
       m_dbConnection.SetPassword(value)

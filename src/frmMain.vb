@@ -1,3 +1,11 @@
+Imports System.Data.SqlServerCe
+Imports System.Data.SQLite
+Imports System.IO
+Imports Npgsql
+Imports ICSharpCode.SharpZipLib.Zip
+Imports ICSharpCode.TextEditor
+Imports ICSharpCode.TextEditor.Document
+
 Partial Public Class frmMain
     Inherits frmBase
 
@@ -132,7 +140,7 @@ Partial Public Class frmMain
     ''' Statements are split on SQLSeparatorText. With UseDBTransactions on, they commit together or
     ''' are rolled back together.
     ''' </summary>
-    Private Function bExecuteBatchSQL(ByRef sSQL As String, ByRef nRecordCount As Long) As Boolean
+    Friend Function bExecuteBatchSQL(ByRef sSQL As String, ByRef nRecordCount As Long) As Boolean
         'for access allow the transactions to be deactivated because it is not supported
         '-------------------------------------------------------------------------------
         Try
@@ -261,7 +269,7 @@ Partial Public Class frmMain
 
             Me.ClearCurrentDataSet()
 
-            Dim dblTime As Double = Timer
+            Dim dblTime As Double = DateAndTime.Timer
             Dim myTextEditorControl As ICSharpCode.TextEditor.TextEditorControl
             Dim sSQL As String = ""
 
@@ -293,7 +301,7 @@ Partial Public Class frmMain
 
                 ' The count is grouped and the time has three decimals, so 1234 rows in a quarter
                 ' second shows "1,234 Records  -  0.250".
-                clsJALDANIX.SetStatus(Format(nRecordCount, "###,###,###,##0") & sSuffix & "  -  " & Format(Timer - dblTime, "####0.000"))
+                clsJALDANIX.SetStatus(Format(nRecordCount, "###,###,###,##0") & sSuffix & "  -  " & Format(DateAndTime.Timer - dblTime, "####0.000"))
 
                 ' Remembered so the SQL export can take the table name from this statement.
                 sLastSQLStatement = sSQL
@@ -327,7 +335,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub dgMain_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgMain_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgMain.CurrentCellChanged
         'this will check if there is a change in the data.
         'if changes are pending then the changes will be processed
         '--------------------------------------------------------
@@ -696,7 +704,7 @@ Partial Public Class frmMain
             ErrorHandlerPrivate(ex, "mnuFileRemove_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
         End Try
     End Sub
-    Private Sub mnuFileSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileSave.Click
+    Private Sub mnuFileSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileSave.Click, tsbFileSave.Click
         Dim myTextEditorControl As ICSharpCode.TextEditor.TextEditorControl
         Try
             'if nothing was selected then exit
@@ -775,5 +783,936 @@ Partial Public Class frmMain
             ErrorHandlerPrivate(ex, "mnuToolsBulkExecute_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
         End Try
     End Sub
+
+
+    Friend WithEvents pnlLogo As System.Windows.Forms.Panel
+    Friend WithEvents mnuHelpSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpEnterCode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblLogoBackground As System.Windows.Forms.Label
+
+    Private Enum ExportType
+        Clipboard = 0
+        File = 1
+    End Enum
+
+    Private Enum DelimiterType
+        TabDelimited = 0
+        CommaDelimited = 1
+        SQLDelimited = 2
+    End Enum
+
+    ''' <summary>
+    ''' Verify that all tabs are saved.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Function CheckSaveTabs() As Boolean
+
+        Try
+            ' Asks about every tab whose editor has a file name and unsaved changes. It returns
+            ' False when the user cancels or an error occurs.
+            For i As Integer = 0 To tabSQL.TabCount - 1
+                For Each ctrl As Control In tabSQL.TabPages(i).Controls
+                    If TypeOf ctrl Is TextEditorControl Then
+                        ' A Tag that is Nothing or not a clsSQLTextboxTag raises an error here,
+                        ' which ends in the handler below and returns False.
+                        Dim tag As clsSQLTextboxTag = CType(ctrl.Tag, clsSQLTextboxTag)
+                        Dim filename As String = tag.FileName
+                        ' Untitled tabs have an empty file name and are never prompted. Nothing
+                        ' compares equal to "" here, so they are skipped as well.
+                        If filename <> "" Then
+                            If tag.IsFileModified = True Then
+                                tabSQL.SelectedIndex = i
+                                Select Case MsgBox("Save Changes to the file [" & filename & "]?", MsgBoxStyle.Question Or MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, "Data Changed")
+                                    Case MsgBoxResult.Yes
+                                        'YES, Save it.
+                                        Call mnuFileSave_Click(mnuFileSave, Nothing)
+
+                                    ' No leaves the file unsaved and moves on to the next tab.
+                                    Case MsgBoxResult.No
+
+                                    ' Cancel stops at once, so later tabs are not asked about.
+                                    Case MsgBoxResult.Cancel
+                                        Return False
+                                End Select
+                            End If
+                        End If
+                    End If
+                Next
+            Next i
+            Return True
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "CheckSaveTabs", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+            ' A failure returns the same result as a cancel.
+            Return False
+
+        End Try
+
+    End Function
+    Private Sub mnuToolsOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsOptions.Click
+
+        Try
+
+            Dim frm As New frmOptions()
+            ' ShowDialog blocks until the options form closes. A modal form is not disposed on
+            ' close, so it is disposed here.
+            frm.ShowDialog(Me)
+            frm.Dispose()
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "mnuToolsOptions_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Loads the tables found in the database to the
+    ''' combo control
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub LoadDatabaseTableNames()
+
+        Try
+            'refresh the tables list
+            cboTables.SelectedIndex = -1
+            cboTables.Items.Clear()
+            ' Without a table map the list stays empty after the clear.
+            If g_tableColumnNames IsNot Nothing Then
+                cboTables.Items.AddRange(g_tableColumnNames.AllKeys)
+            End If
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "LoadDatabaseTableNames", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+    End Sub
+    Public Sub SetDataModified(ByRef a_tag As clsSQLTextboxTag)      'byref so that contents can be changed in this function ONLY.
+
+        Try
+            a_tag.IsDataModified = True
+            ' Untitled tabs only get the data flag. The file flag is tracked only for tabs with a
+            ' file name.
+            If a_tag.FileName <> "" Then
+                ' SetFormText runs only when the flag first turns on, not on every later edit.
+                If a_tag.IsFileModified = False Then
+                    a_tag.IsFileModified = True 'also, set the file modified flag
+                    SetFormText()
+                End If
+            End If
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "SetDataModified", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' The edit menu items forward to the toolbar handlers so both use one code path.
+    ''' </summary>
+    Private Sub CutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CutToolStripMenuItem.Click
+        Call tsbCut_Click(tsbCut, Nothing)
+    End Sub
+
+    Private Sub CopyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToolStripMenuItem.Click
+        Call tsbCopy_Click(tsbCopy, Nothing)
+    End Sub
+
+    Private Sub PasteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
+        Call tsbPaste_Click(tsbPaste, Nothing)
+    End Sub
+
+    Private Sub mnuDatabaseInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDatabaseInfo.Click
+
+        Try
+            ' With no database open, nothing is shown.
+            If g_database IsNot Nothing Then
+                Dim DBInfo As String = g_database.GetDatabaseInformation()
+                ' No exception is passed, and InformationMode shows DBInfo under its own title.
+                ErrorHandlerPrivate(Nothing, "GetDatabaseInformation", True, DBInfo, clsJALDANIX.ErrorModes.InformationMode, "Database Connection Information")
+            End If
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "mnuDatabaseInfo_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+    End Sub
+
+    Private Sub lnkVelredex_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkVelredex.LinkClicked
+
+        Try
+
+            clsJALDANIX.OpenURL("http://www.toolmaker.example")
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "lnkVelredex_LinkClicked", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the logo panel against the right edge but never lets it move left past the Retrieve
+    ''' First 100 button. On a narrow form it runs past the right edge instead.
+    ''' </summary>
+    Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+
+        Try
+            Dim regLeft As Integer
+            Dim minLeft As Integer
+            Dim ypos As Integer = 13
+            ' With a 4-pixel resize border, padding is 17. An 800-wide form with a 200-wide panel
+            ' gives a left of 583, and the minimum is the button's right edge plus 8.
+            Dim padding As Integer = ypos + SystemInformation.HorizontalResizeBorderThickness
+
+            'determine where the Registration panel can be left at
+            regLeft = Me.Width - pnlLogo.Width - padding
+
+            'determine the minimum location that the registration panel can be left at - right of the Retrieve First 100 button
+            minLeft = btnRetrieveFirst100.Left + btnRetrieveFirst100.Width + (padding \ 2)
+
+            'make sure the registration isn't less than the minimum
+            If regLeft < minLeft Then regLeft = minLeft
+
+            'set it!
+            pnlLogo.Left = regLeft
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "frmMain_Resize", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+    End Sub
+
+    Private Sub mnuHelpEnterCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpEnterCode.Click
+
+        Try
+            Dim frm As New frmRegister()
+            frm.ShowDialog(Me)
+            frm.Dispose()
+            frm = Nothing
+
+            ' The flag is read after the dialog closes. If registration did not succeed, the
+            ' controls stay visible.
+            If g_isAppRegistered Then
+                Call HideRegistrationControls()
+            End If
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "mnuHelpEnterCode_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Hides the menu entry, its separator, the logo panel and its backing label. Nothing here
+    ''' shows them again.
+    ''' </summary>
+    Public Sub HideRegistrationControls()
+
+        Try
+            mnuHelpSeparator1.Visible = False
+            mnuHelpEnterCode.Visible = False
+            pnlLogo.Visible = False
+            lblLogoBackground.Visible = False
+
+        Catch exp As Exception
+            ErrorHandlerPrivate(exp, "HideRegistrationControls", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        End Try
+
+    End Sub
+
+#Region " Start and Close "
+
+    ''' <summary>
+    ''' Opens the settings database, creating it on the first start, and checks the registration.
+    ''' While the program is unregistered the trial dialog comes first.
+    ''' </summary>
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            g_frmMain = Me
+            g_appTitle = clsJALDANIX.GetAppTitle()
+            SetFormText()
+
+            OpenConnectionDatabase()
+            If g_connectionDb Is Nothing Then
+                Application.Exit()
+                End
+            End If
+
+            g_installDate = Date.Parse(g_connectionDb(clsDatabase.AppSettings.InstallDate), Globalization.CultureInfo.InvariantCulture)
+            If New clsSerialNumberGenerator().IsSerialNumberValid(g_connectionDb(clsDatabase.AppSettings.RegKey)) Then
+                g_isAppRegistered = True
+                HideRegistrationControls()
+            Else
+                Dim frm As New frmRegister()
+                frm.ShowDialog()
+                frm.Dispose()
+            End If
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "frmMain_Load", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens the settings database in the user's working directory. On the first start its tables
+    ''' are created at version 1; clsDatabaseUpdates then lifts it to the current version.
+    ''' </summary>
+    Private Sub OpenConnectionDatabase()
+        Dim l_fileName As String = clsFile.CurrentUserWorkingDirectory("QueryTool2008.db")
+        Dim l_isNew As Boolean = Not clsFile.FileExists(l_fileName)
+        Dim l_sql As New List(Of String)
+
+        System.IO.Directory.CreateDirectory(clsFile.CurrentUserWorkingDirectory())
+        g_connectionDb = New clsDatabaseSQLite()
+        If Not g_connectionDb.OpenDb(l_fileName, "") Then
+            g_connectionDb.ShowLastError(Me.Name, "OpenConnectionDatabase", l_fileName)
+            g_connectionDb = Nothing
+            Exit Sub
+        End If
+
+        If l_isNew Then
+            l_sql.Add("CREATE TABLE application_settings (setting_name VARCHAR(50) NOT NULL PRIMARY KEY, setting_value TEXT)")
+            l_sql.Add("CREATE TABLE sequences (sequence_name VARCHAR(50) NOT NULL PRIMARY KEY, sequence_value INTEGER NOT NULL)")
+            l_sql.Add("INSERT INTO sequences (sequence_name, sequence_value) VALUES ('connection_id', 1)")
+            l_sql.Add("INSERT INTO sequences (sequence_name, sequence_value) VALUES ('tab_id', 1)")
+            l_sql.Add("CREATE TABLE connections (connection_id INTEGER NOT NULL PRIMARY KEY, connection_description VARCHAR(255), database_type VARCHAR(50), " & _
+                      "connection_tab_index INTEGER, server_name VARCHAR(255), database_name VARCHAR(255), use_custom_port BIT, custom_port_number INTEGER, " & _
+                      "windows_authentication BIT, login_name VARCHAR(255), login_password VARCHAR(255), file_name VARCHAR(1024), file_password VARCHAR(255), connection_string TEXT)")
+            l_sql.Add("CREATE TABLE tabs (tab_id INTEGER NOT NULL PRIMARY KEY, connection_id INTEGER NOT NULL, tab_order INTEGER, file_name VARCHAR(1024), sql_text TEXT)")
+            l_sql.Add("INSERT INTO application_settings (setting_name, setting_value) VALUES ('database_version', '1')")
+            If Not g_connectionDb.ExecuteSQLBatch(l_sql, True) Then
+                g_connectionDb.ShowLastError(Me.Name, "OpenConnectionDatabase", l_fileName)
+            End If
+            g_connectionDb(clsDatabase.AppSettings.InstallDate) = Now.ToString("s", Globalization.CultureInfo.InvariantCulture)
+        End If
+
+        clsDatabaseUpdates.CheckDatabaseVersion(g_connectionDb)
+    End Sub
+
+    ''' <summary>
+    ''' Connects to the last connection when auto-connect is on; otherwise the connection list
+    ''' opens.
+    ''' </summary>
+    Private Sub frmMain_PostOpen() Handles Me.PostOpen
+        Dim l_message As String = ""
+        Try
+            If My.Settings.AutoDatabaseConnect AndAlso My.Settings.LastConnectionId <> "" AndAlso ConnectToDatabase(My.Settings.LastConnectionId, l_message) Then
+                Exit Sub
+            End If
+            tsbConnect_Click(tsbConnect, Nothing)
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "frmMain_PostOpen", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            If Not CheckSaveTabs() Then
+                e.Cancel = True
+                Exit Sub
+            End If
+            SaveTabData()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "frmMain_FormClosing", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
+    ' F5 runs the SQL and F2 opens the SQL builder; KeyPreview sends the keys here first.
+    Private Sub frmMain_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        Try
+            If e.KeyCode = Keys.F5 Then
+                btnGo_Click(btnGo, Nothing)
+            ElseIf e.KeyCode = Keys.F2 Then
+                btnSql_Click(btnSql, Nothing)
+            End If
+        Catch ex As System.Exception
+            ErrorHandlerPrivate(ex, "KeyDown", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Public Sub SetStatus(ByVal a_statusText As String)
+        lblStatus.Text = a_statusText
+    End Sub
+
+    Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click, tsbAbout.Click
+        Try
+            Dim frm As New frmAbout()
+            frm.ShowDialog(Me)
+            frm.Dispose()
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "mnuHelpAbout_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+#End Region
+
+#Region " Connect "
+
+    Private Sub tsbConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbConnect.Click
+        Try
+            SaveTabData()
+            If Not CheckSaveTabs() Then Exit Sub
+
+            Dim frm As New frmConnections()
+            frm.ShowDialog(Me)
+            frm.Dispose()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "tsbConnect_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Connects to the saved connection a_connectionId. On success it becomes g_database, its
+    ''' tables fill the combo and its SQL tabs come back; on failure a_message tells why.
+    ''' </summary>
+    Public Function ConnectToDatabase(ByVal a_connectionId As String, ByRef a_message As String) As Boolean
+        Dim l_table As New DataTable()
+        Dim l_row As DataRow
+        Dim l_database As clsDatabase
+        Dim l_server As String
+
+        Try
+            Using l_command As SQLiteCommand = g_connectionDb.CreateCommand("SELECT * FROM connections WHERE connection_id = @p0", clsJALDANIX.ValInteger(a_connectionId, 0))
+                l_table.Load(l_command.ExecuteReader())
+            End Using
+            If l_table.Rows.Count = 0 Then
+                a_message = "The connection [" & a_connectionId & "] was not found."
+                Return False
+            End If
+            l_row = l_table.Rows(0)
+
+            Select Case l_row("database_type").ToString
+                Case "SQL Server"
+                    l_database = New clsDatabaseSqlClient()
+                Case "SQL Server CE"
+                    l_database = New clsDatabaseSqlServerCe()
+                Case "PostgreSQL"
+                    l_database = New clsDatabasePostgreSQL()
+                Case "SQLite"
+                    l_database = New clsDatabaseSQLite()
+                Case "ODBC"
+                    l_database = New clsDatabaseODBC()
+                Case Else
+                    l_database = New clsDatabaseOleDB()
+            End Select
+
+            Select Case clsJALDANIX.ValInteger(l_row("connection_tab_index").ToString, 0)
+                Case uctConnectionsEditList.ConnectionTabs.ServerDatabase
+                    l_server = l_row("server_name").ToString
+                    If clsJALDANIX.ValBoolean(l_row("use_custom_port").ToString) Then
+                        If l_database.DatabaseType = clsDatabase.DatabaseTypes.PostgreSql Then
+                            l_server &= ";Port=" & l_row("custom_port_number").ToString
+                        Else
+                            l_server &= "," & l_row("custom_port_number").ToString
+                        End If
+                    End If
+                    If clsJALDANIX.ValBoolean(l_row("windows_authentication").ToString) AndAlso l_database.DatabaseType = clsDatabase.DatabaseTypes.SqlServer Then
+                        l_database.ConnectString = "Data Source=" & l_server & ";Initial Catalog=" & l_row("database_name").ToString & ";Integrated Security=SSPI;"
+                    Else
+                        l_database.Server = l_server
+                        l_database.Database = l_row("database_name").ToString
+                        l_database.UserName = l_row("login_name").ToString
+                        l_database.Password = l_row("login_password").ToString
+                    End If
+                Case uctConnectionsEditList.ConnectionTabs.FileName
+                    Select Case l_row("database_type").ToString
+                        Case "SQLite"
+                            l_database.ConnectString = "Data Source=" & l_row("file_name").ToString & ";Version=3;"
+                            If l_row("file_password").ToString <> "" Then CType(l_database, clsDatabaseSQLite).SqlitePassword = l_row("file_password").ToString
+                        Case "Access"
+                            l_database.ConnectString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & l_row("file_name").ToString & ";Jet OLEDB:Database Password=" & l_row("file_password").ToString & ";"
+                        Case Else
+                            l_database.ConnectString = "Data Source=" & l_row("file_name").ToString & ";Password=" & l_row("file_password").ToString & ";"
+                    End Select
+                Case Else
+                    l_database.ConnectString = l_row("connection_string").ToString
+            End Select
+
+            If Not l_database.Connect() Then
+                a_message = l_database.ErrorMessage
+                Return False
+            End If
+
+            If g_database IsNot Nothing Then g_database.Close()
+            ClearCurrentDataSet()
+            g_database = l_database
+            g_database.ConnectionId = clsJALDANIX.ValInteger(a_connectionId, 0)
+            g_database.ConnectionName = l_row("connection_description").ToString
+            My.Settings.LastConnectionId = a_connectionId
+
+            g_tableColumnNames = New Collections.Specialized.NameValueCollection()
+            g_database.GetSchema(g_tableColumnNames)
+            LoadDatabaseTableNames()
+            LoadTabs()
+            SetFormText()
+            Return True
+
+        Catch ex As Exception
+            a_message = ex.Message
+            Return False
+        End Try
+    End Function
+
+#End Region
+
+#Region " SQL Tabs "
+
+    ''' <summary>
+    ''' The editor on a tab page, or Nothing.
+    ''' </summary>
+    Private Function GetTabTextBox(ByVal a_page As TabPage) As TextEditorControl
+        If a_page IsNot Nothing Then
+            For Each ctrl As Control In a_page.Controls
+                If TypeOf ctrl Is TextEditorControl Then Return CType(ctrl, TextEditorControl)
+            Next
+        End If
+        Return Nothing
+    End Function
+
+    Public Function GetCurrentTextBox() As TextEditorControl
+        Return GetTabTextBox(tabSQL.SelectedTab)
+    End Function
+
+    ''' <summary>
+    ''' The editor options every SQL editor gets.
+    ''' </summary>
+    Public Sub SetupTextBoxHighlighting(ByVal a_textBox As TextEditorControl)
+        a_textBox.ShowEOLMarkers = False
+        a_textBox.ShowSpaces = False
+        a_textBox.ShowTabs = False
+        a_textBox.ShowVRuler = False
+    End Sub
+
+    Private Function GetTabCaption(ByVal a_tag As clsSQLTextboxTag) As String
+        If a_tag.FileName = "" Then Return "SQL Statement"
+        Return clsFile.GetFileName(a_tag.FileName)
+    End Function
+
+    Private Function AddSqlTab(ByVal a_tag As clsSQLTextboxTag, ByVal a_sql As String) As TextEditorControl
+        Dim l_page As New TabPage(GetTabCaption(a_tag))
+        Dim l_textBox As New TextEditorControl()
+
+        l_textBox.Dock = DockStyle.Fill
+        l_textBox.ContextMenuStrip = ctxTextBox
+        SetupTextBoxHighlighting(l_textBox)
+        l_textBox.Text = a_sql
+        l_textBox.Tag = a_tag
+        AddHandler l_textBox.TextChanged, AddressOf TextBox_TextChanged
+        l_page.Controls.Add(l_textBox)
+        tabSQL.TabPages.Add(l_page)
+        Return l_textBox
+    End Function
+
+    Private Sub TextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        SetDataModified(CType(CType(sender, TextEditorControl).Tag, clsSQLTextboxTag))
+    End Sub
+
+    ''' <summary>
+    ''' Shows the SQL tabs saved for the connected database in their order, or one empty tab.
+    ''' </summary>
+    Private Sub LoadTabs()
+        Dim l_table As New DataTable()
+        Dim l_tag As clsSQLTextboxTag
+
+        tabSQL.TabPages.Clear()
+        g_database.NextTabOrderIndex = 0
+        Using l_command As SQLiteCommand = g_connectionDb.CreateCommand("SELECT tab_id, tab_order, file_name, sql_text FROM tabs WHERE connection_id = @p0 ORDER BY tab_order", g_database.ConnectionId)
+            l_table.Load(l_command.ExecuteReader())
+        End Using
+        For Each l_row As DataRow In l_table.Rows
+            l_tag = New clsSQLTextboxTag()
+            l_tag.TabId = CInt(l_row("tab_id"))
+            l_tag.TabOrder = clsJALDANIX.ValInteger(l_row("tab_order").ToString, 0)
+            l_tag.FileName = l_row("file_name").ToString
+            AddSqlTab(l_tag, l_row("sql_text").ToString)
+            g_database.NextTabOrderIndex = l_tag.TabOrder + 1
+        Next
+        If tabSQL.TabCount = 0 Then tsbNew_Click(tsbNew, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Writes every tab whose data changed into the tabs table of the settings database.
+    ''' </summary>
+    Public Sub SaveTabData()
+        Dim l_textBox As TextEditorControl
+        Dim l_tag As clsSQLTextboxTag
+
+        Try
+            If g_database Is Nothing Then Exit Sub
+            For Each l_page As TabPage In tabSQL.TabPages
+                l_textBox = GetTabTextBox(l_page)
+                l_tag = CType(l_textBox.Tag, clsSQLTextboxTag)
+                If l_tag.IsDataModified Then
+                    Using l_command As SQLiteCommand = g_connectionDb.CreateCommand("INSERT OR REPLACE INTO tabs (tab_id, connection_id, tab_order, file_name, sql_text) VALUES (@p0, @p1, @p2, @p3, @p4)", _
+                                                                                    l_tag.TabId, g_database.ConnectionId, l_tag.TabOrder, l_tag.FileName, l_textBox.Text)
+                        l_command.ExecuteNonQuery()
+                    End Using
+                    l_tag.IsDataModified = False
+                End If
+            Next
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "SaveTabData", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The title shows the connection and the current tab's file, with " *" while the file has
+    ''' unsaved changes.
+    ''' </summary>
+    Public Sub SetFormText()
+        Dim l_text As String = g_appTitle
+        Dim l_textBox As TextEditorControl = GetCurrentTextBox()
+        Dim l_tag As clsSQLTextboxTag
+
+        If g_database IsNot Nothing Then l_text &= " - " & g_database.ConnectionName
+        If l_textBox IsNot Nothing Then
+            l_tag = CType(l_textBox.Tag, clsSQLTextboxTag)
+            tabSQL.SelectedTab.Text = GetTabCaption(l_tag)
+            If l_tag.FileName <> "" Then
+                l_text &= " - " & l_tag.FileName
+                If l_tag.IsFileModified Then l_text &= " *"
+            End If
+        End If
+        Me.Text = l_text
+    End Sub
+
+    Private Sub tsbNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbNew.Click
+        Dim l_tag As New clsSQLTextboxTag()
+
+        Try
+            If g_database Is Nothing Then Exit Sub
+            l_tag.TabId = CInt(g_connectionDb.GetNextSequence("tab_id"))
+            l_tag.TabOrder = g_database.NextTabOrderIndex
+            g_database.NextTabOrderIndex += 1
+            l_tag.IsDataModified = True
+            AddSqlTab(l_tag, "")
+            tabSQL.SelectedIndex = tabSQL.TabCount - 1
+            SaveTabData()
+            SetFormText()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "tsbNew_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub tsbClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbClose.Click
+        Dim l_textBox As TextEditorControl = GetCurrentTextBox()
+        Dim l_tag As clsSQLTextboxTag
+
+        Try
+            If l_textBox Is Nothing Then Exit Sub
+            l_tag = CType(l_textBox.Tag, clsSQLTextboxTag)
+            If l_tag.FileName <> "" AndAlso l_tag.IsFileModified Then
+                Select Case MsgBox("Save Changes to the file [" & l_tag.FileName & "]?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, "Data Changed")
+                    Case MsgBoxResult.Yes
+                        Call mnuFileSave_Click(mnuFileSave, Nothing)
+                    Case MsgBoxResult.Cancel
+                        Exit Sub
+                End Select
+            End If
+
+            Using l_command As SQLiteCommand = g_connectionDb.CreateCommand("DELETE FROM tabs WHERE tab_id = @p0", l_tag.TabId)
+                l_command.ExecuteNonQuery()
+            End Using
+            tabSQL.TabPages.Remove(tabSQL.SelectedTab)
+            SetFormText()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "tsbClose_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub tsbLeft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbLeft.Click
+        MoveCurrentTab(-1)
+    End Sub
+
+    Private Sub tsbRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbRight.Click
+        MoveCurrentTab(1)
+    End Sub
+
+    ''' <summary>
+    ''' Moves the current tab one place and swaps its TabOrder with the tab it passes.
+    ''' </summary>
+    Private Sub MoveCurrentTab(ByVal a_step As Integer)
+        Dim l_index As Integer = tabSQL.SelectedIndex
+        Dim l_page As TabPage
+        Dim l_tag, l_otherTag As clsSQLTextboxTag
+        Dim l_tabOrder As Integer
+
+        Try
+            If l_index < 0 OrElse l_index + a_step < 0 OrElse l_index + a_step >= tabSQL.TabCount Then Exit Sub
+            l_page = tabSQL.TabPages(l_index)
+            l_tag = CType(GetTabTextBox(l_page).Tag, clsSQLTextboxTag)
+            l_otherTag = CType(GetTabTextBox(tabSQL.TabPages(l_index + a_step)).Tag, clsSQLTextboxTag)
+            l_tabOrder = l_tag.TabOrder
+            l_tag.TabOrder = l_otherTag.TabOrder
+            l_otherTag.TabOrder = l_tabOrder
+            l_tag.IsDataModified = True
+            l_otherTag.IsDataModified = True
+
+            m_slidingTabs = True
+            tabSQL.TabPages.Remove(l_page)
+            tabSQL.TabPages.Insert(l_index + a_step, l_page)
+            tabSQL.SelectedTab = l_page
+            SaveTabData()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "MoveCurrentTab", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        Finally
+            m_slidingTabs = False
+        End Try
+    End Sub
+
+#End Region
+
+#Region " SQL Files "
+
+    Private Sub tsbFileOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbFileOpen.Click
+        Dim l_fileName As String
+        Dim l_textBox As TextEditorControl
+
+        Try
+            If g_database Is Nothing Then Exit Sub
+            l_fileName = clsFile.GetOpenFileName(My.Settings.LastPath, "", "sql", "SQL Files (*.sql)|*.sql|All files (*.*)|*.*", Me)
+            If l_fileName = "" Then Exit Sub
+
+            tsbNew_Click(tsbNew, Nothing)
+            l_textBox = GetCurrentTextBox()
+            l_textBox.Text = clsFile.ReadFile(l_fileName)
+            CType(l_textBox.Tag, clsSQLTextboxTag).FileName = l_fileName
+            My.Settings.LastPath = clsFile.GetPath(l_fileName)
+            SetFormText()
+            SaveTabData()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "tsbFileOpen_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub mnuFileSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileSaveAs.Click
+        Dim l_textBox As TextEditorControl = GetCurrentTextBox()
+        Dim l_tag As clsSQLTextboxTag
+        Dim l_fileName As String
+        Dim l_sql As String
+
+        Try
+            If l_textBox Is Nothing Then Exit Sub
+            l_tag = CType(l_textBox.Tag, clsSQLTextboxTag)
+            l_fileName = clsFile.GetSaveFileName(My.Settings.LastPath, clsFile.GetFileName(l_tag.FileName), "sql", "SQL Files (*.sql)|*.sql|All files (*.*)|*.*", Me)
+            If l_fileName = "" Then Exit Sub
+
+            l_sql = l_textBox.Text
+            clsFile.SaveDataToFile(l_fileName, l_sql, False)
+            l_tag.FileName = l_fileName
+            l_tag.IsFileModified = False
+            l_tag.IsDataModified = True
+            My.Settings.LastPath = clsFile.GetPath(l_fileName)
+            SetFormText()
+            SaveTabData()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "mnuFileSaveAs_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+#End Region
+
+#Region " Edit "
+
+    Private Sub tsbCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbCut.Click
+        Dim l_textBox As TextEditorControl = GetCurrentTextBox()
+        Try
+            If l_textBox IsNot Nothing AndAlso l_textBox.ActiveTextAreaControl.SelectionManager.HasSomethingSelected Then
+                Clipboard.SetText(l_textBox.ActiveTextAreaControl.SelectionManager.SelectionCollection(0).SelectedText)
+                TextBoxInsert(l_textBox, "")
+            End If
+        Catch ex As System.Exception
+            ErrorHandlerPrivate(ex, "tsbCut_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub tsbCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbCopy.Click
+        Dim l_textBox As TextEditorControl = GetCurrentTextBox()
+        Try
+            If l_textBox IsNot Nothing AndAlso l_textBox.ActiveTextAreaControl.SelectionManager.HasSomethingSelected Then
+                Clipboard.SetText(l_textBox.ActiveTextAreaControl.SelectionManager.SelectionCollection(0).SelectedText)
+            End If
+        Catch ex As System.Exception
+            ErrorHandlerPrivate(ex, "tsbCopy_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub tsbPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbPaste.Click
+        Dim l_textBox As TextEditorControl = GetCurrentTextBox()
+        Try
+            If l_textBox IsNot Nothing Then TextBoxInsert(l_textBox, Clipboard.GetText)
+        Catch ex As System.Exception
+            ErrorHandlerPrivate(ex, "tsbPaste_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub tsbComment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbComment.Click
+        If GetCurrentTextBox() IsNot Nothing Then TextBoxComment(GetCurrentTextBox())
+    End Sub
+
+    Private Sub tsbUncomment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbUncomment.Click
+        If GetCurrentTextBox() IsNot Nothing Then TextBoxUncomment(GetCurrentTextBox())
+    End Sub
+
+    Public Sub TextBoxComment(ByVal a_textBox As TextEditorControl)
+        CommentLines(a_textBox, True)
+    End Sub
+
+    Public Sub TextBoxUncomment(ByVal a_textBox As TextEditorControl)
+        CommentLines(a_textBox, False)
+    End Sub
+
+    ''' <summary>
+    ''' Adds or removes a leading "--" on each selected line, or on the caret's line, and selects
+    ''' those lines.
+    ''' </summary>
+    Private Sub CommentLines(ByVal a_textBox As TextEditorControl, ByVal a_comment As Boolean)
+        Dim l_lines() As String
+        Dim l_firstLine, l_lastLine As Integer
+
+        Try
+            With a_textBox.ActiveTextAreaControl
+                If .SelectionManager.HasSomethingSelected Then
+                    l_firstLine = .SelectionManager.SelectionCollection(0).StartPosition.Y
+                    l_lastLine = a_textBox.Document.OffsetToPosition(.SelectionManager.SelectionCollection(0).Offset + .SelectionManager.SelectionCollection(0).Length).Y
+                Else
+                    l_firstLine = .Caret.Position.Y
+                    l_lastLine = l_firstLine
+                End If
+            End With
+
+            l_lines = a_textBox.Text.Split(ChrW(10))
+            For i As Integer = l_firstLine To l_lastLine
+                If a_comment Then
+                    l_lines(i) = "--" & l_lines(i)
+                ElseIf l_lines(i).TrimStart.StartsWith("--") Then
+                    l_lines(i) = l_lines(i).Remove(l_lines(i).IndexOf("--"), 2)
+                End If
+            Next
+            a_textBox.Text = String.Join(ChrW(10), l_lines)
+            a_textBox.ActiveTextAreaControl.SelectionManager.SetSelection(New Point(0, l_firstLine), New Point(l_lines(l_lastLine).TrimEnd(ChrW(13)).Length, l_lastLine))
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "CommentLines", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+#End Region
+
+#Region " Run SQL "
+
+    ''' <summary>
+    ''' Runs the current tab's SQL, or only its selected text when ExecuteSelectedTextOnly is on. A
+    ''' SELECT fills the grid; anything else runs as a batch.
+    ''' </summary>
+    Friend Sub btnGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGo.Click
+        Dim nRecordCount As Long
+        Dim l_textBox As TextEditorControl
+        Dim sSQL As String
+        Dim nStart As Integer
+
+        Try
+            SaveTabData()
+            l_textBox = GetCurrentTextBox()
+            If l_textBox Is Nothing OrElse g_database Is Nothing Then Exit Sub
+
+            If My.Settings.ExecuteSelectedTextOnly AndAlso l_textBox.ActiveTextAreaControl.SelectionManager.HasSomethingSelected Then
+                sSQL = l_textBox.ActiveTextAreaControl.SelectionManager.SelectionCollection(0).SelectedText
+            Else
+                sSQL = l_textBox.Text
+            End If
+            If My.Settings.StripSQLChars1 Then RemoveSingleLineComments(sSQL, "--")
+            If My.Settings.StripSQLChars2 Then RemoveSingleLineComments(sSQL, "/*")
+
+            btnSql.Enabled = False
+            btnGo.Enabled = False
+            btnRetrieveAll.Enabled = False
+            btnRetrieveFirst100.Enabled = False
+            clsJALDANIX.DoEvents()
+            clsJALDANIX.UseWaitCursor = True
+
+            Me.ClearCurrentDataSet()
+
+            Dim dblTime As Double = DateAndTime.Timer
+            nStart = FirstCharIndex(sSQL)
+            If nStart >= 0 AndAlso sSQL.Length >= nStart + 6 AndAlso sSQL.Substring(nStart, 6).ToUpper = "SELECT" Then
+                bExecuteSelectSQL(sSQL, nRecordCount)
+                If nRecordCount >= 0 Then
+                    clsJALDANIX.SetStatus(Format(nRecordCount, "###,###,###,##0") & CStr(IIf(nRecordCount = 1, " Record", " Records")) & "  -  " & Format(DateAndTime.Timer - dblTime, "####0.000"))
+                    sLastSQLStatement = sSQL
+                End If
+            ElseIf bExecuteBatchSQL(sSQL, nRecordCount) Then
+                clsJALDANIX.SetStatus(Format(g_database.RecordsAffected, "###,###,###,##0") & " Records Affected  -  " & Format(DateAndTime.Timer - dblTime, "####0.000"))
+            End If
+
+            l_textBox.Focus()
+
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "btnGo_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+
+        Finally
+            btnSql.Enabled = True
+            btnGo.Enabled = True
+            btnRetrieveAll.Enabled = True
+            btnRetrieveFirst100.Enabled = True
+
+            clsJALDANIX.UseWaitCursor = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Drops everything from a_marker to the end of each line.
+    ''' </summary>
+    Private Sub RemoveSingleLineComments(ByRef a_sql As String, ByVal a_marker As String)
+        Dim l_lines() As String = a_sql.Split(ChrW(10))
+        Dim l_pos As Integer
+
+        For i As Integer = 0 To l_lines.Length - 1
+            l_pos = l_lines(i).IndexOf(a_marker)
+            If l_pos >= 0 Then l_lines(i) = l_lines(i).Substring(0, l_pos)
+        Next
+        a_sql = String.Join(ChrW(10), l_lines)
+    End Sub
+
+    Private Sub btnRetrieveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRetrieveAll.Click
+        Try
+            SelectDataFromTable(cboTables.Text, True)
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "btnRetrieveAll_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub btnSql_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSql.Click
+        Try
+            If GetCurrentTextBox() Is Nothing Then Exit Sub
+            Dim frm As New frmSqlBuilder()
+            frm.ShowDialog(Me)
+            frm.Dispose()
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "btnSql_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+#End Region
 
 End Class

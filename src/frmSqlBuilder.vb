@@ -227,7 +227,7 @@ Public Class frmSqlBuilder
                 TextBoxSelStartLen(txtSQL, sel, len)
                 ' Mid is 1-based, so sel + 1 reads the character just after the caret.
                 If Mid(txtSQL.Text, sel + 1, 1) = ")" Then
-                    txtSQL.ActiveTextAreaControl.Caret.Position = txtSQL.Document.OffsetToPosition(txtSQL.ActiveTextAreaControl.Caret.Offset + 2)
+                    txtSQL.ActiveTextAreaControl.Caret.Position = txtSQL.Document.OffsetToPosition(txtSQL.ActiveTextAreaControl.Caret.Offset + 1)
                 End If
 
                 txtSQL.Focus()
@@ -282,7 +282,7 @@ Public Class frmSqlBuilder
             TextBoxInsert(txtSQL, textToInsert)
 
             ' Automatically move the caret to a more likely location
-            If Right(textToInsert, 2) = "()" Then
+            If Strings.Right(textToInsert, 2) = "()" Then
                 ' If the text ends with () then move the caret to just before the )
                 txtSQL.ActiveTextAreaControl.Caret.Position = txtSQL.Document.OffsetToPosition(txtSQL.ActiveTextAreaControl.Caret.Offset - 1)
             ElseIf Mid(txtSQL.Text, txtSQL.ActiveTextAreaControl.Caret.Offset + 1, 1) = ")" Then

@@ -69,9 +69,8 @@ Public Class uctBaseFormGridViewEditList
 
             If CheckSave() Then
                 RaiseEvent CloseParentForm()
+                Me.CloseForm()
             End If
-
-            Me.CloseForm()
 
         Catch ex As Exception
             Me.ErrorHandlerPrivate(ex, "btnClose_Click", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
@@ -90,9 +89,11 @@ Public Class uctBaseFormGridViewEditList
 
         Try
 
-            ' Enter on the main form triggers Save, and Esc triggers Close.
-            modApplication.g_frmMain.AcceptButton = btnSave
-            modApplication.g_frmMain.CancelButton = btnClose
+            ' Enter on the host form triggers Save, and Esc triggers Close. Setting CancelButton gives
+            ' btnClose the DialogResult Cancel, which would close a modal host past CheckSave.
+            Me.ParentForm.AcceptButton = btnSave
+            Me.ParentForm.CancelButton = btnClose
+            btnClose.DialogResult = DialogResult.None
 
         Catch ex As Exception
             Me.ErrorHandlerPrivate(ex, "FormDisplayed", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")

@@ -537,9 +537,9 @@ Public Class uctConnectionsEditList
     Try
       If a_defaultButton Is Nothing Then
         ' With no argument, Enter triggers Save.
-        g_frmMain.AcceptButton = btnSave
+        Me.ParentForm.AcceptButton = btnSave
       Else
-        g_frmMain.AcceptButton = a_defaultButton
+        Me.ParentForm.AcceptButton = a_defaultButton
       End If
     Catch ex As Exception
       ErrorHandlerPrivate(ex, "SetDefaultButton", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
