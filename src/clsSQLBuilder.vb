@@ -397,9 +397,9 @@ Public Class clsSQLBuilder
                 End If
             Next
 
-            ' Removes the trailing ", " plus the line break from AppendLine: 2 + 2 characters with
-            ' the Windows newline. At least one non-key column is expected.
-            l_string.Length -= 4
+            ' Removes the trailing ", " plus the line break from AppendLine. At least one non-key
+            ' column is expected.
+            l_string.Length -= 2 + Environment.NewLine.Length
 
             l_string.Append(Me.BuildWhereClause)
 

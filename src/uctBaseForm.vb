@@ -68,7 +68,7 @@ Public Class uctBaseForm
         Try
             frmHost = Me.ParentForm
             If frmHost Is Nothing Then frmHost = Me.FindForm
-            If frmHost IsNot Nothing Then frmHost.Close()
+            If frmHost IsNot Nothing AndAlso Not frmHost.IsDisposed Then frmHost.Close()
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "CloseForm", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
         End Try
@@ -195,8 +195,8 @@ Public Class uctBaseForm
     End Function
 
     ''' <summary>
-    ''' Looks the name up among the child controls, then among the designer fields, which also reach
-    ''' controls on tab pages that are currently taken out of their tab control.
+    ''' Looks the name up among the child controls, then among the control members the designer
+    ''' declares, which also reach controls on tab pages currently taken out of their tab control.
     ''' </summary>
     Private Function FindNamedControl(ByVal a_name As String) As Control
         Dim found() As Control

@@ -23,6 +23,7 @@ Public Class uctDataGridView
 
     Private m_suppressSelectionChanged As Boolean = False
     Private m_sortCurrentRow As DataGridViewRow = Nothing
+    Private m_selectRowDeferred As Boolean = False
 
 #End Region
 
@@ -176,8 +177,22 @@ Public Class uctDataGridView
             End If
             If Not Me.Rows(a_row).Selected Then Me.Rows(a_row).Selected = True
 
+        Catch ex As InvalidOperationException When Me.IsHandleCreated AndAlso Not m_selectRowDeferred
+            ' The .NET grid refuses to move the current cell from inside its own selection change, as
+            ' when an edit list puts the selection back on the row being edited; the move is made
+            ' once that change has ended.
+            m_selectRowDeferred = True
+            Me.BeginInvoke(New Action(Of Integer)(AddressOf SelectRowDeferred), a_row)
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "SelectRow", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+        End Try
+    End Sub
+
+    Private Sub SelectRowDeferred(ByVal a_row As Integer)
+        Try
+            SelectRow(a_row)
+        Finally
+            m_selectRowDeferred = False
         End Try
     End Sub
 
@@ -354,8 +369,9 @@ Public Class uctDataGridView
     End Sub
 
     ''' <summary>
-    ''' Whole numbers compare by value and after any text in the same column, check boxes False before
-    ''' True, and text alphabetically regardless of case.
+    ''' Asked by the .NET grid for each pair (Mono's grid compares the shown text, or the numbers when
+    ''' every value is one, on its own). Whole numbers compare by value and after any text in the same
+    ''' column, check boxes False before True, and text alphabetically regardless of case.
     ''' </summary>
     Protected Overrides Sub OnSortCompare(ByVal e As DataGridViewSortCompareEventArgs)
         MyBase.OnSortCompare(e)
