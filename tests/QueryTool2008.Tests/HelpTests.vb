@@ -1,0 +1,97 @@
+Public Class HelpTests
+
+    <Fact>
+    Public Sub EnterRegistrationCodeRefusesWrongAndEmptyCodesAndShowsTheTrial()
+        Dim l_main As frmMain = TestHost.MainForm()
+        Dim l_days As String = "", l_messages As New List(Of String)
+        TestHost.AnswerMessageBox(DialogResult.OK, Sub(t) l_messages.Add(t))
+        TestHost.AnswerMessageBox(DialogResult.OK, Sub(t) l_messages.Add(t))
+        TestHost.Answer("frmRegister", Sub(f)
+                                           Dim l_form As frmRegister = CType(f, frmRegister)
+                                           l_days = l_form.lblTrialDays.Text
+                                           ' Queued, so the message boxes are answered in the dialog's own loop.
+                                           l_form.BeginInvoke(Sub()
+                                                                  l_form.txtRegCode.Text = "ABCD-EFGH-1234"
+                                                                  l_form.btnRegister.PerformClick()
+                                                                  l_form.txtRegCode.Text = "   "
+                                                                  l_form.btnRegister.PerformClick()
+                                                                  l_form.btnCancel.PerformClick()
+                                                              End Sub)
+                                       End Sub)
+        TestHost.Run(Sub() l_main.mnuHelpEnterCode.PerformClick())
+
+        Assert.Equal("You have 30 trial days left", l_days)
+        Assert.Equal({"Invalid Registration Code.", "Please enter a Registration Code."}, l_messages.ToArray())
+        TestHost.Run(Sub()
+                         Assert.False(g_isAppRegistered)
+                         Assert.True(l_main.mnuHelpEnterCode.Available)
+                         Assert.True(l_main.pnlLogo.Visible)
+                         Assert.Equal("", g_connectionDb(clsDatabase.AppSettings.RegKey))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnInstallDate40DaysBackShowsTheTrialExpiredAndStoresIt()
+        Dim l_main As frmMain = TestHost.MainForm()
+        Dim l_days As String = "", l_button As String = "", l_stored As Boolean
+        Dim l_installDate As Date = g_installDate
+        TestHost.Answer("frmRegister", Sub(f)
+                                           l_days = CType(f, frmRegister).lblTrialDays.Text
+                                           l_button = CType(f, frmRegister).btnCancel.Text
+                                           ' Exit Application would end the process and every other close is refused, so it is disposed.
+                                           f.Dispose()
+                                       End Sub)
+        Try
+            TestHost.Run(Sub()
+                             g_installDate = Now.AddDays(-40)
+                             l_main.mnuHelpEnterCode.PerformClick()
+                             l_stored = g_connectionDb.ApplicationSettingBoolean(clsDatabase.AppSettings.IsTrialExpired)
+                         End Sub)
+        Finally
+            TestHost.Run(Sub()
+                             g_installDate = l_installDate
+                             g_connectionDb.ApplicationSettingBoolean(clsDatabase.AppSettings.IsTrialExpired) = False
+                         End Sub)
+        End Try
+
+        Assert.Equal("Your trial period expired.", l_days)
+        Assert.Equal("Exit Application", l_button)
+        Assert.True(l_stored)
+    End Sub
+
+    <Fact>
+    Public Sub AboutOpensFromTheMenuAndTheToolbarWithTitleAndVersion()
+        Dim l_main As frmMain = TestHost.MainForm()
+        Dim l_seen As New List(Of String)
+        For i As Integer = 1 To 2
+            TestHost.Answer("frmAbout", Sub(f)
+                                            l_seen.Add(CType(f, frmAbout).lblTitle.Text & " " & CType(f, frmAbout).lblVersion.Text)
+                                            CType(f, frmAbout).btnOK.PerformClick()
+                                        End Sub)
+        Next
+        TestHost.Run(Sub()
+                         l_main.mnuHelpAbout.PerformClick()
+                         l_main.tsbAbout.PerformClick()
+                     End Sub)
+
+        Dim l_expected As String = "Query Tool 2008 Version " & clsJALDANIX.GetAppVersion(True)
+        Assert.Equal({l_expected, l_expected}, l_seen.ToArray())
+        Assert.Matches("^Query Tool 2008 Version \d+\.\d+\.\d{3}$", l_expected)
+    End Sub
+
+    <Fact>
+    Public Sub TheLogoPanelKeepsToTheRightEdgeWhenTheWindowIsResized()
+        Dim l_main As frmMain = TestHost.MainForm()
+        TestHost.Run(Sub()
+                         Dim l_width As Integer = l_main.Width
+                         Dim l_gap As Integer = l_width - l_main.pnlLogo.Right
+                         Try
+                             l_main.Width = l_width + 200
+                             Assert.Equal(l_gap, l_main.Width - l_main.pnlLogo.Right)
+                         Finally
+                             l_main.Width = l_width
+                         End Try
+                     End Sub)
+    End Sub
+
+End Class
