@@ -26,7 +26,9 @@ Partial Public Class frmMain
 
             If Not fobjDataTable Is Nothing Then fobjDataTable.Dispose()
             fobjDataTable = Nothing
-            dgMain.DataSource = Nothing
+            ' An empty table rather than none: under Mono the grid fails whenever the focus leaves
+            ' it while it is bound to nothing.
+            dgMain.DataSource = New DataTable()
             ' Reset to the first row of the fresh grid, to match the row-change check in
             ' dgMain_CurrentCellChanged.
             fnCellRow = 0
