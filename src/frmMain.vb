@@ -1415,6 +1415,7 @@ Partial Public Class frmMain
     Private Sub tsbClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbClose.Click
         Dim l_textBox As TextEditorControl = GetCurrentTextBox()
         Dim l_tag As clsSQLTextboxTag
+        Dim l_page As TabPage
 
         Try
             If l_textBox Is Nothing Then Exit Sub
@@ -1431,7 +1432,10 @@ Partial Public Class frmMain
             Using l_command As SQLiteCommand = g_connectionDb.CreateCommand("DELETE FROM tabs WHERE tab_id = @p0", l_tag.TabId)
                 l_command.ExecuteNonQuery()
             End Using
-            tabSQL.TabPages.Remove(tabSQL.SelectedTab)
+            ' The next tab is shown first: under Mono, taking out the shown page leaves none on screen.
+            l_page = tabSQL.SelectedTab
+            If tabSQL.SelectedIndex < tabSQL.TabCount - 1 Then tabSQL.SelectedIndex += 1
+            tabSQL.TabPages.Remove(l_page)
             SetFormText()
 
         Catch ex As Exception
@@ -1458,19 +1462,21 @@ Partial Public Class frmMain
 
         Try
             If l_index < 0 OrElse l_index + a_step < 0 OrElse l_index + a_step >= tabSQL.TabCount Then Exit Sub
-            l_page = tabSQL.TabPages(l_index)
-            l_tag = CType(GetTabTextBox(l_page).Tag, clsSQLTextboxTag)
-            l_otherTag = CType(GetTabTextBox(tabSQL.TabPages(l_index + a_step)).Tag, clsSQLTextboxTag)
+            l_page = tabSQL.TabPages(l_index + a_step)
+            l_tag = CType(GetTabTextBox(tabSQL.TabPages(l_index)).Tag, clsSQLTextboxTag)
+            l_otherTag = CType(GetTabTextBox(l_page).Tag, clsSQLTextboxTag)
             l_tabOrder = l_tag.TabOrder
             l_tag.TabOrder = l_otherTag.TabOrder
             l_otherTag.TabOrder = l_tabOrder
             l_tag.IsDataModified = True
             l_otherTag.IsDataModified = True
 
+            ' The tab passed moves, not the current one: under Mono, taking out the shown page can
+            ' leave another page on screen.
             m_slidingTabs = True
             tabSQL.TabPages.Remove(l_page)
-            tabSQL.TabPages.Insert(l_index + a_step, l_page)
-            tabSQL.SelectedTab = l_page
+            tabSQL.TabPages.Insert(l_index, l_page)
+            tabSQL.SelectedIndex = l_index + a_step
             SaveTabData()
 
         Catch ex As Exception
