@@ -10,14 +10,12 @@ Class clsFile
   ''' <param name="a_fileName">The file to open.</param>
   ''' <returns>The entire file as a String.</returns>
   Public Shared Function ReadFile(ByVal a_fileName As String) As String
-    Dim FileSizeBytes As Byte()
-
     Try
       ' A missing file returns "" instead of raising an error. Any read failure is rethrown with
-      ' the file name attached.
+      ' the file name attached. The byte order mark that SaveDataToFile writes under Mono, where
+      ' Encoding.Default is UTF-8, is read as such and not kept in the text.
       If FileExists(a_fileName) Then
-        FileSizeBytes = My.Computer.FileSystem.ReadAllBytes(a_fileName)
-        Return clsJALDANIX.ByteArrayToString(FileSizeBytes)
+        Return My.Computer.FileSystem.ReadAllText(a_fileName, System.Text.Encoding.Default)
       Else
         Return ""
       End If
