@@ -1602,7 +1602,7 @@ Partial Public Class frmMain
             With a_textBox.ActiveTextAreaControl
                 If .SelectionManager.HasSomethingSelected Then
                     l_firstLine = .SelectionManager.SelectionCollection(0).StartPosition.Y
-                    l_lastLine = a_textBox.Document.OffsetToPosition(.SelectionManager.SelectionCollection(0).Offset + .SelectionManager.SelectionCollection(0).Length).Y
+                    l_lastLine = a_textBox.Document.OffsetToPosition(.SelectionManager.SelectionCollection(0).Offset + .SelectionManager.SelectionCollection(0).Length - 1).Y
                 Else
                     l_firstLine = .Caret.Position.Y
                     l_lastLine = l_firstLine
