@@ -91,10 +91,12 @@ Namespace ICSharpCode.TextEditor
             OnTextChanged(e)
         End Sub
 
-        ' A context menu set on this control is the one the inner box shows.
+        ' A context menu set on this control is the one the inner box shows, in place of the menu
+        ' Mono's TextBox has of its own.
         Protected Overrides Sub OnContextMenuStripChanged(e As EventArgs)
             MyBase.OnContextMenuStripChanged(e)
             _box.ContextMenuStrip = ContextMenuStrip
+            _box.ContextMenu = Nothing
         End Sub
 
         ' Focus() on this control passes the focus on to the inner box.
