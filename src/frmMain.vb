@@ -1040,6 +1040,8 @@ Partial Public Class frmMain
             g_frmMain = Me
             g_appTitle = clsJALDANIX.GetAppTitle()
             SetFormText()
+            ' The result grid starts bound to an empty table, as it is after every clear.
+            ClearCurrentDataSet()
 
             OpenConnectionDatabase()
             If g_connectionDb Is Nothing Then

@@ -173,6 +173,7 @@ Public Module TestHost
     ''' Connects to a new SQLite file holding the table items (id, name, price) with three rows.
     ''' </summary>
     Public Function ConnectSQLite() As String
+        MainForm()
         Dim l_file As String = IO.Path.Combine(DataFolder, "data" & Guid.NewGuid.ToString("N") & ".db")
         Using l_connection As New Data.SQLite.SQLiteConnection("Data Source=" & l_file & ";Version=3;")
             l_connection.Open()
