@@ -541,7 +541,7 @@ Public Class clsDatabaseODBC
             sb.Append("Connection Type: " & m_dbConnection.GetType.AssemblyQualifiedName.ToString & vbCrLf)
             ' The password is stripped because this text is meant for display.
             sb.Append("Connection String: " & RemoveConnectStingPassword(m_dbConnection.ConnectionString) & vbCrLf)
-            sb.Append("State: " & m_dbConnection.State.GetType.Name & vbCrLf)
+            sb.Append("State: " & m_dbConnection.State.ToString() & vbCrLf)
 
             Return sb.ToString
 

@@ -563,7 +563,7 @@ Partial Public Class clsDatabasePostgreSQL
             info.Append("Connection Type: " & m_dbConnection.GetType().AssemblyQualifiedName.ToString() & vbNewLine)
             ' The password is removed before the connection string is added to the displayed text.
             info.Append("Connection String: " & RemoveConnectStingPassword(m_dbConnection.ConnectionString) & vbNewLine)
-            info.Append("State: " & m_dbConnection.State().GetType().Name & vbNewLine)
+            info.Append("State: " & m_dbConnection.State.ToString() & vbNewLine)
 
             Return info.ToString()
 

@@ -414,7 +414,7 @@ Public Class clsDatabaseSQLite
       l_info.Append("Connection Type: " & m_dbConnection.GetType.AssemblyQualifiedName.ToString & vbNewLine)
       ' The password is removed from the string before it is shown.
       l_info.Append("Connection String: " & RemoveConnectStingPassword(m_dbConnection.ConnectionString) & vbNewLine)
-      l_info.Append("State: " & m_dbConnection.State.GetType.Name & vbNewLine)
+      l_info.Append("State: " & m_dbConnection.State.ToString() & vbNewLine)
 
       Return l_info.ToString
     Catch ex As Exception

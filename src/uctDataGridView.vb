@@ -251,14 +251,17 @@ Public Class uctDataGridView
     ''' </summary>
     Public Sub AddRow(ByVal ParamArray a_values() As Object)
         Dim rowValues(Me.ColumnCount - 1) As Object
+        Dim rowNew As New DataGridViewRow
         Dim iColumn As Integer
 
         Try
             For iColumn = 0 To Math.Min(a_values.Length, Me.ColumnCount) - 1
                 rowValues(iColumn) = ToCellValue(iColumn, a_values(iColumn))
             Next
-            ' The values go in with the row, so a handler woken by the new row reads them.
-            Me.Rows.Add(rowValues)
+            ' The values go in with the row, so a handler woken by the new row reads them (Mono's
+            ' Rows.Add(values) fills the cells only after the row is in the grid).
+            rowNew.CreateCells(Me, rowValues)
+            Me.Rows.Add(rowNew)
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "AddRow", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
         End Try
