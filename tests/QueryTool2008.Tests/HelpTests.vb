@@ -38,8 +38,8 @@ Public Class HelpTests
         TestHost.Answer("frmRegister", Sub(f)
                                            l_days = CType(f, frmRegister).lblTrialDays.Text
                                            l_button = CType(f, frmRegister).btnCancel.Text
-                                           ' Exit Application would end the process and every other close is refused, so it is disposed.
-                                           f.Dispose()
+                                           ' Exit Application would end the process and every other close is refused, so it is hidden.
+                                           f.Hide()
                                        End Sub)
         Try
             TestHost.Run(Sub()
@@ -50,6 +50,8 @@ Public Class HelpTests
         Finally
             TestHost.Run(Sub()
                              g_installDate = l_installDate
+                             ' Mono enables the owner again only when a dialog closes itself.
+                             l_main.Enabled = True
                              g_connectionDb.ApplicationSettingBoolean(clsDatabase.AppSettings.IsTrialExpired) = False
                          End Sub)
         End Try
