@@ -100,13 +100,15 @@ Partial Public Class frmMain
                     bIsReadOnly = True
 
                 Else
-                    'format the column lengths
-                    '--------------------------
-                    FormatDataGridColumns(dgMain, fobjDataTable)
-
                     'this is the inital association between the datatable and the datagrid
                     '---------------------------------------------------------------------
                     dgMain.SetDataBinding(fobjDataTable, "")
+
+                    'format the column lengths
+                    '--------------------------
+                    ' After the binding: Mono's DataGrid takes up a new table style only while it
+                    ' has a source, and otherwise keeps the columns of the first result.
+                    FormatDataGridColumns(dgMain, fobjDataTable)
                 End If
 
                 dgMain.ReadOnly = bIsReadOnly
@@ -119,13 +121,13 @@ Partial Public Class frmMain
                     g_database.ShowLastError(Me.Name, "bExecuteSelectSQL", "")
                     'there has been an error that should have been reported
                 Else
-                    'format the column lengths
-                    '--------------------------
-                    FormatDataGridColumns(dgMain, fobjDataTable)
-
                     'this is the inital association between the datatable and the datagrid
                     '---------------------------------------------------------------------
                     dgMain.DataSource = fobjDataTable
+
+                    'format the column lengths
+                    '--------------------------
+                    FormatDataGridColumns(dgMain, fobjDataTable)
                 End If
             End If
 
@@ -355,6 +357,17 @@ Partial Public Class frmMain
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "dgMain_CurrentCellChanged", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
 
+        End Try
+    End Sub
+
+    Private Sub dgMain_EnterLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgMain.Enter, dgMain.Leave
+        Try
+            ' After Enter and Leave, Mono's DataGrid edits the current cell or ends the edit through
+            ' its list manager, and throws while it has no source (before the first result or
+            ' after ClearCurrentDataSet); an empty table stands in.
+            If dgMain.DataSource Is Nothing Then dgMain.DataSource = New DataTable()
+        Catch ex As Exception
+            ErrorHandlerPrivate(ex, "dgMain_EnterLeave", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
         End Try
     End Sub
 
