@@ -360,17 +360,6 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub dgMain_EnterLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgMain.Enter, dgMain.Leave
-        Try
-            ' After Enter and Leave, Mono's DataGrid edits the current cell or ends the edit through
-            ' its list manager, and throws while it has no source (before the first result or
-            ' after ClearCurrentDataSet); an empty table stands in.
-            If dgMain.DataSource Is Nothing Then dgMain.DataSource = New DataTable()
-        Catch ex As Exception
-            ErrorHandlerPrivate(ex, "dgMain_EnterLeave", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
-        End Try
-    End Sub
-
     Private Sub ExportData(ByVal nExportType As ExportType, ByVal nDelimiterType As DelimiterType)
         Dim nRecord As Integer
         Dim nStartField As Integer
