@@ -345,6 +345,14 @@ Public Class uctDataGridView
 
 #Region "Overrides"
 
+    ''' <summary>
+    ''' Mono's grid clears its selection while it is disposed; that is not a new selection either.
+    ''' </summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        m_suppressSelectionChanged = True
+        MyBase.Dispose(disposing)
+    End Sub
+
     Protected Overrides Sub OnSelectionChanged(ByVal e As System.EventArgs)
         ' Emptying the grid, or following the current record through a sort, is not a new selection.
         If Not m_suppressSelectionChanged Then MyBase.OnSelectionChanged(e)
