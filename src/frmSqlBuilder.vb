@@ -181,7 +181,7 @@ Public Class frmSqlBuilder
                 If InStr(1, tblname, ".") > 0 Then
                     tblname = """" & tblname & """"
                 End If
-                TextBoxInsert(txtSQL, tblname)
+                TextBoxInsert(txtSQL, SpacedText(tblname))
                 txtSQL.Focus()
             End If
         Catch ex As System.Exception
@@ -222,7 +222,7 @@ Public Class frmSqlBuilder
                 ' with the column left unquoted.
                 If InStr(1, tblname, ".") > 0 Then tblname = """" & tblname & """"
                 colname = dgvColumns(0)
-                TextBoxInsert(txtSQL, tblname & "." & colname)
+                TextBoxInsert(txtSQL, SpacedText(tblname & "." & colname))
 
                 TextBoxSelStartLen(txtSQL, sel, len)
                 ' Mid is 1-based, so sel + 1 reads the character just after the caret.
@@ -279,7 +279,7 @@ Public Class frmSqlBuilder
             ' The caret checks below read the caret after this insert. "MIN()" leaves the caret
             ' between the parentheses, while "COUNT(*)" ends in ")" rather than "()" and so is not
             ' stepped back.
-            TextBoxInsert(txtSQL, textToInsert)
+            TextBoxInsert(txtSQL, SpacedText(textToInsert))
 
             ' Automatically move the caret to a more likely location
             If Strings.Right(textToInsert, 2) = "()" Then
@@ -303,6 +303,19 @@ Public Class frmSqlBuilder
         End Try
     End Sub
 
+
+    ' A piece is set apart by one space from the word before the caret, so "SELECT * FROM" and a
+    ' double-clicked table give "SELECT * FROM orders"; nothing is added after "(" or a blank, or
+    ' before a comma or a line break.
+    Private Function SpacedText(ByVal a_text As String) As String
+        Dim sel, len As Integer
+        TextBoxSelStartLen(txtSQL, sel, len)
+        If sel > 0 AndAlso a_text <> "" AndAlso InStr(" " & vbTab & vbCr & vbLf & "(", Mid(txtSQL.Text, sel, 1)) = 0 _
+                AndAlso InStr(" " & vbTab & vbCr & vbLf & ",", Strings.Left(a_text, 1)) = 0 Then
+            Return " " & a_text
+        End If
+        Return a_text
+    End Function
 
     Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
         Try
