@@ -26,42 +26,6 @@ Namespace System.Data.SqlServerCe
             Me.SelectCommand = New SqlCeCommand(selectCommandText, selectConnection)
         End Sub
 
-        Public Shadows Property SelectCommand As SqlCeCommand
-            Get
-                Return CType(MyBase.SelectCommand, SqlCeCommand)
-            End Get
-            Set(ByVal value As SqlCeCommand)
-                MyBase.SelectCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property InsertCommand As SqlCeCommand
-            Get
-                Return CType(MyBase.InsertCommand, SqlCeCommand)
-            End Get
-            Set(ByVal value As SqlCeCommand)
-                MyBase.InsertCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property UpdateCommand As SqlCeCommand
-            Get
-                Return CType(MyBase.UpdateCommand, SqlCeCommand)
-            End Get
-            Set(ByVal value As SqlCeCommand)
-                MyBase.UpdateCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property DeleteCommand As SqlCeCommand
-            Get
-                Return CType(MyBase.DeleteCommand, SqlCeCommand)
-            End Get
-            Set(ByVal value As SqlCeCommand)
-                MyBase.DeleteCommand = value
-            End Set
-        End Property
-
         Friend Property Builder As SqlCeCommandBuilder
             Get
                 Return m_builder
