@@ -660,7 +660,7 @@ Partial Class frmMain
         Me.lnkVelredex.Size = New System.Drawing.Size(121, 13)
         Me.lnkVelredex.TabIndex = 6
         Me.lnkVelredex.TabStop = True
-        Me.lnkVelredex.Text = "http://www.querytool.example"
+        Me.lnkVelredex.Text = "http://www.toolmaker.example"
         '
         'PictureBox1
         '

@@ -535,9 +535,9 @@ Partial Public Class frmMain
             If My.Settings.StripSQLChars1 Then RemoveSingleLineComments(sSQL, "--")
             If My.Settings.StripSQLChars2 Then RemoveSingleLineComments(sSQL, "/*")
 
-            'replace the cr/lf with a space and tabs and multiple spaces
+            'replace the cr/lf (and lone lf or cr) with a space and tabs and multiple spaces
             '-----------------------------------------------------------
-            sSQL = sSQL.Replace(vbCrLf, " ")
+            sSQL = sSQL.Replace(vbCrLf, " ").Replace(vbLf, " ").Replace(vbCr, " ")
             sSQL = sSQL.Replace(vbTab, " ")
 
             ' One Replace pass only halves runs of spaces: five spaces become three, then two.
@@ -1051,7 +1051,8 @@ Partial Public Class frmMain
                 End
             End If
 
-            g_installDate = Date.Parse(g_connectionDb(clsDatabase.AppSettings.InstallDate), Globalization.CultureInfo.InvariantCulture)
+            ' An InstallDate that does not parse is left as Date.MinValue, which counts as expired.
+            If Not Date.TryParse(g_connectionDb(clsDatabase.AppSettings.InstallDate), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, g_installDate) Then g_installDate = Date.MinValue
             If New clsSerialNumberGenerator().IsSerialNumberValid(g_connectionDb(clsDatabase.AppSettings.RegKey)) Then
                 g_isAppRegistered = True
                 HideRegistrationControls()
@@ -1063,6 +1064,11 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "frmMain_Load", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+            ' The registration check fails closed.
+            If Not g_isAppRegistered Then
+                Application.Exit()
+                End
+            End If
         End Try
     End Sub
 

@@ -38,6 +38,8 @@ Public Class frmRegister
             Dim iDaysLeft As Integer
 
             Icon = modApplication.g_frmMain.Icon
+            ' Mono makes a form without a ControlBox shorter than its designer's ClientSize.
+            ClientSize = New Size(465, 127)
 
             'For now the trial period is 30 days
             iDaysLeft = 30 - DateDiff(DateInterval.Day, modApplication.g_installDate, Now)

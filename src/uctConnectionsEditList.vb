@@ -614,6 +614,7 @@ Public Class uctConnectionsEditList
 
   Private Sub rdbDatabaseAuthentication_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbDatabaseAuthentication.CheckedChanged
     Try
+      DataChanged = True
       If DirectCast(sender, RadioButton).Checked Then
         ' The login fields are enabled only under database authentication. Choosing Windows
         ' authentication disables them but keeps their text, which is still saved.
@@ -627,6 +628,7 @@ Public Class uctConnectionsEditList
 
   Private Sub rdbWindowsAuthentication_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbWindowsAuthentication.CheckedChanged
     Try
+      DataChanged = True
       If DirectCast(sender, RadioButton).Checked Then
         txtLogin_Name.Enabled = False
         txtLogin_Password.Enabled = False

@@ -68,6 +68,8 @@ Namespace ICSharpCode.TextEditor
                     MyBase.Text = value
                 Else
                     _box.Text = value
+                    ' The caret goes to the start: Mono's TextBox selects all on its first focus when no selection was set.
+                    _box.Select(0, 0)
                 End If
             End Set
         End Property

@@ -37,9 +37,15 @@ Public Class ConnectionTests
                              l.btnSave.PerformClick()
                              l.btnNew.PerformClick()
                              l.txtConnection_Description.Text = "other"
-                             l.cboDatabase_Type.SelectedItem = "SQLite"
-                             l.txtFile_Name.Text = "other.db"
+                             l.cboDatabase_Type.SelectedItem = "SQL Server"
+                             l.txtServer_Name.Text = "db1"
+                             l.txtDatabase_Name.Text = "master"
+                             l.txtLogin_Name.Text = "sa"
                              l.btnSave.PerformClick()
+                             ' Only the authentication changes.
+                             l.rdbDatabaseAuthentication.Checked = True
+                             l.btnSave.PerformClick()
+                             Assert.Equal(0, g_connectionDb.GetSingleValueInteger("SELECT windows_authentication FROM connections WHERE connection_description = 'other'"))
                              TestHost.AnswerMessageBox(DialogResult.Yes)
                              l.btnDelete.PerformClick()
                          End Sub)

@@ -31,33 +31,45 @@ Public Class HelpTests
     End Sub
 
     <Fact>
-    Public Sub AnInstallDate40DaysBackShowsTheTrialExpiredAndStoresIt()
+    Public Sub AnInstallDate40DaysBackOrUnreadableAtStartShowsTheTrialExpired()
         Dim l_main As frmMain = TestHost.MainForm()
-        Dim l_days As String = "", l_button As String = "", l_stored As Boolean
-        Dim l_installDate As Date = g_installDate
-        TestHost.Answer("frmRegister", Sub(f)
-                                           l_days = CType(f, frmRegister).lblTrialDays.Text
-                                           l_button = CType(f, frmRegister).btnCancel.Text
-                                           ' Exit Application would end the process and every other close is refused, so it is hidden.
-                                           f.Hide()
-                                       End Sub)
+        Dim l_seen As New List(Of String), l_stored As Boolean
+        Dim l_installDate As Date = g_installDate, l_settings As clsDatabase = g_connectionDb
+        For i As Integer = 1 To 2
+            TestHost.Answer("frmRegister", Sub(f)
+                                               Dim l_form As frmRegister = CType(f, frmRegister)
+                                               l_seen.Add(l_form.lblTrialDays.Text & "|" & l_form.btnCancel.Text & "|" & (l_form.lblTrialDays.Bottom <= l_form.ClientSize.Height).ToString)
+                                               ' Exit Application would end the process and every other close is refused, so it is hidden.
+                                               f.Hide()
+                                           End Sub)
+        Next
         Try
             TestHost.Run(Sub()
                              g_installDate = Now.AddDays(-40)
                              l_main.mnuHelpEnterCode.PerformClick()
                              l_stored = g_connectionDb.ApplicationSettingBoolean(clsDatabase.AppSettings.IsTrialExpired)
+                             g_connectionDb.ApplicationSettingBoolean(clsDatabase.AppSettings.IsTrialExpired) = False
+                             ' A start with an InstallDate that is not a date.
+                             g_connectionDb(clsDatabase.AppSettings.InstallDate) = "not a date"
+                             TestHost.Answer("frmConnections", Sub(f) f.Close())
+                             Using l_start As New frmMain()
+                                 l_start.Show()
+                                 Application.DoEvents()
+                             End Using
                          End Sub)
         Finally
             TestHost.Run(Sub()
+                             g_frmMain = l_main
+                             g_connectionDb = l_settings
                              g_installDate = l_installDate
+                             g_connectionDb(clsDatabase.AppSettings.InstallDate) = l_installDate.ToString("s", Globalization.CultureInfo.InvariantCulture)
                              ' Mono enables the owner again only when a dialog closes itself.
                              l_main.Enabled = True
                              g_connectionDb.ApplicationSettingBoolean(clsDatabase.AppSettings.IsTrialExpired) = False
                          End Sub)
         End Try
 
-        Assert.Equal("Your trial period expired.", l_days)
-        Assert.Equal("Exit Application", l_button)
+        Assert.Equal({"Your trial period expired.|Exit Application|True", "Your trial period expired.|Exit Application|True"}, l_seen.ToArray())
         Assert.True(l_stored)
     End Sub
 

@@ -180,7 +180,8 @@ Public Class RunSqlTests
         Dim l_comma, l_tab, l_sql As String
         Try
             Settings.ExportColumnNames = True
-            Go("SELECT * FROM " & l_table & " WHERE id < 3 ORDER BY id")
+            ' On two lines, as the editor gives them (LF).
+            Go("SELECT *" & vbLf & "FROM " & l_table & " WHERE id < 3 ORDER BY id")
             l_comma = AnswerSaveFile("txt")
             TestHost.Run(Sub() g_frmMain.mnuExportCommaFile.PerformClick())
             l_tab = AnswerSaveFile("txt")

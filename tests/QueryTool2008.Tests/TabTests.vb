@@ -59,6 +59,10 @@ Public Class TabTests
 
                          Assert.True(l_main.ConnectToDatabase(g_database.ConnectionId.ToString, l_message), l_message)
                          Assert.Equal("A,C", String.Join(",", From l_page As TabPage In l_main.tabSQL.TabPages Select l_text = l_page.Controls(0).Text))
+                         ' A restored tab takes the focus with nothing selected, so typing does not replace its SQL.
+                         l_main.GetCurrentTextBox().Focus()
+                         Application.DoEvents()
+                         Assert.False(l_main.GetCurrentTextBox().ActiveTextAreaControl.SelectionManager.HasSomethingSelected)
                          l_main.tsbNew.PerformClick()
                          Assert.Equal("A,C,", SavedTabs())
                      End Sub)
