@@ -149,7 +149,6 @@ Partial Public Class clsDatabasePostgreSQL
     Protected Overrides Sub ErrorHandlerPrivate(ByVal a_exception As System.Exception, ByVal a_functionName As String, Optional ByVal a_sql As String = "", Optional ByVal a_displayError As Boolean = False)
 
         Dim pgException As Npgsql.NpgsqlException
-        Dim i As Integer
         Dim errorStart As Integer
 
         Try

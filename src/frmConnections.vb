@@ -24,10 +24,6 @@ Public Class frmConnections
         m_connections.RaiseFormDisplayed()
     End Sub
 
-    Private Sub m_connections_CloseParentForm() Handles m_connections.CloseParentForm
-        Me.Close()
-    End Sub
-
     ' The list refuses to close while it holds changes the user did not save or discard.
     Private Sub frmConnections_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not m_connections.CanClose Then e.Cancel = True

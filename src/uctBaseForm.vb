@@ -67,7 +67,6 @@ Public Class uctBaseForm
 
         Try
             frmHost = Me.ParentForm
-            If frmHost Is Nothing Then frmHost = Me.FindForm
             If frmHost IsNot Nothing AndAlso Not frmHost.IsDisposed Then frmHost.Close()
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "CloseForm", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
@@ -121,7 +120,7 @@ Public Class uctBaseForm
 
     ''' <summary>
     ''' Runs a_sql and copies row 0 into the controls named by a three-letter prefix and the column
-    ''' name (txtConnection_ID for connection_id, also cbo, chk and nud). a_database Nothing means
+    ''' name (txtConnection_ID for connection_id, also cbo). a_database Nothing means
     ''' g_database. Returns False, with the error shown, when the query fails or finds no row.
     ''' </summary>
     Protected Function FillFromSQL(ByVal a_sql As String, ByRef a_dataResult As clsDataResult, ByVal a_database As clsDatabase) As Boolean
@@ -143,16 +142,12 @@ Public Class uctBaseForm
 
             For iColumn = 0 To a_dataResult.ColumnCount - 1
                 sValue = a_dataResult.Item(0, iColumn)
-                For Each sPrefix As String In New String() {"txt", "cbo", "chk", "nud"}
+                For Each sPrefix As String In New String() {"txt", "cbo"}
                     ctl = FindNamedControl(sPrefix & a_dataResult.ColumnName(iColumn))
                     If TypeOf ctl Is TextBoxBase Then
                         ctl.Text = sValue
                     ElseIf TypeOf ctl Is ComboBox Then
                         SetComboBox(DirectCast(ctl, ComboBox), sValue)
-                    ElseIf TypeOf ctl Is CheckBox Then
-                        DirectCast(ctl, CheckBox).Checked = a_dataResult.ItemBoolean(0, iColumn)
-                    ElseIf TypeOf ctl Is NumericUpDown Then
-                        ControlFunctions.SetNumericUpDown(DirectCast(ctl, NumericUpDown), sValue)
                     End If
                 Next
             Next

@@ -22,8 +22,6 @@ Public Class uctDataGridView
 #Region "Member Variables"
 
     Private m_suppressSelectionChanged As Boolean = False
-    Private m_sortCurrentRow As DataGridViewRow = Nothing
-    Private m_selectRowDeferred As Boolean = False
 
 #End Region
 
@@ -49,9 +47,9 @@ Public Class uctDataGridView
 #Region "Columns"
 
     ''' <summary>
-    ''' Creates or sets up column a_column. a_width 0 hides it, a negative width makes it fill that
-    ''' share of the grid (-75 and -25 split 3 to 1), a positive one is in pixels. a_sortable lets a
-    ''' header click sort on it; a_editable lifts the read-only state for this column alone.
+    ''' Adds column a_column; the columns are set up in order. a_width 0 hides it, a negative width
+    ''' makes it fill that share of the grid (-75 and -25 split 3 to 1). a_sortable lets a header
+    ''' click sort on it. The grid stays read-only.
     ''' </summary>
     Public Sub SetGridProperties(ByVal a_column As Integer, ByVal a_headerText As String, ByVal a_width As Integer, _
                 ByVal a_dataType As ColumnDataTypes, ByVal a_displayType As ColumnDisplayTypes, _
@@ -60,57 +58,24 @@ Public Class uctDataGridView
         Dim col As DataGridViewColumn
 
         Try
-            ' Columns before this one that do not exist yet are added as text columns, to be set up by
-            ' their own call.
-            Do While Me.Columns.Count < a_column
-                Me.Columns.Add(New DataGridViewTextBoxColumn)
-            Loop
-
             If a_displayType = ColumnDisplayTypes.DataGridViewCheckBoxColumn Then
                 col = New DataGridViewCheckBoxColumn
             Else
                 col = New DataGridViewTextBoxColumn
             End If
-            If a_column < Me.Columns.Count Then
-                If Me.Columns(a_column).GetType Is col.GetType Then
-                    col = Me.Columns(a_column)
-                Else
-                    Me.Columns.RemoveAt(a_column)
-                    Me.Columns.Insert(a_column, col)
-                End If
-            Else
-                Me.Columns.Add(col)
-            End If
+            Me.Columns.Add(col)
 
             col.HeaderText = a_headerText
             col.Tag = a_dataType
             If a_width = 0 Then
                 col.Visible = False
-            ElseIf a_width < 0 Then
-                col.Visible = True
+            Else
                 col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
                 col.FillWeight = -a_width
-            Else
-                col.Visible = True
-                col.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
-                col.Width = a_width
             End If
             col.DefaultCellStyle.Alignment = a_alignment
             col.DefaultCellStyle.Format = a_format
-            If a_sortable Then
-                col.SortMode = DataGridViewColumnSortMode.Automatic
-            Else
-                col.SortMode = DataGridViewColumnSortMode.NotSortable
-            End If
-            If a_editable AndAlso Me.ReadOnly Then
-                ' The first editable column lifts the grid-wide read-only state, so every other
-                ' column is made read-only on its own.
-                Me.ReadOnly = False
-                For Each colOther As DataGridViewColumn In Me.Columns
-                    colOther.ReadOnly = True
-                Next
-            End If
-            col.ReadOnly = Not a_editable
+            If a_sortable Then col.SortMode = DataGridViewColumnSortMode.Automatic
 
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "SetGridProperties", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
@@ -177,22 +142,8 @@ Public Class uctDataGridView
             End If
             If Not Me.Rows(a_row).Selected Then Me.Rows(a_row).Selected = True
 
-        Catch ex As InvalidOperationException When Me.IsHandleCreated AndAlso Not m_selectRowDeferred
-            ' The .NET grid refuses to move the current cell from inside its own selection change, as
-            ' when an edit list puts the selection back on the row being edited; the move is made
-            ' once that change has ended.
-            m_selectRowDeferred = True
-            Me.BeginInvoke(New Action(Of Integer)(AddressOf SelectRowDeferred), a_row)
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "SelectRow", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
-        End Try
-    End Sub
-
-    Private Sub SelectRowDeferred(ByVal a_row As Integer)
-        Try
-            SelectRow(a_row)
-        Finally
-            m_selectRowDeferred = False
         End Try
     End Sub
 
@@ -332,15 +283,6 @@ Public Class uctDataGridView
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Also taken by a header click. The row current before the sort is current again after it (see
-    ''' OnSorted).
-    ''' </summary>
-    Public Overloads Overrides Sub Sort(ByVal a_dataGridViewColumn As DataGridViewColumn, ByVal a_direction As System.ComponentModel.ListSortDirection)
-        m_sortCurrentRow = Me.CurrentRow
-        MyBase.Sort(a_dataGridViewColumn, a_direction)
-    End Sub
-
 #End Region
 
 #Region "Overrides"
@@ -354,52 +296,8 @@ Public Class uctDataGridView
     End Sub
 
     Protected Overrides Sub OnSelectionChanged(ByVal e As System.EventArgs)
-        ' Emptying the grid, or following the current record through a sort, is not a new selection.
+        ' Emptying the grid is not a new selection.
         If Not m_suppressSelectionChanged Then MyBase.OnSelectionChanged(e)
-    End Sub
-
-    ''' <summary>
-    ''' Not every runtime moves the current cell with its row when sorting, so the row that was current
-    ''' is made current again, quietly, before Sorted handlers read CurrentRowNumber.
-    ''' </summary>
-    Protected Overrides Sub OnSorted(ByVal e As System.EventArgs)
-        Try
-            If m_sortCurrentRow IsNot Nothing AndAlso m_sortCurrentRow.Index >= 0 AndAlso _
-                        m_sortCurrentRow.Index <> Me.CurrentRowNumber Then
-                m_suppressSelectionChanged = True
-                SelectRow(m_sortCurrentRow.Index)
-            End If
-        Catch ex As Exception
-            ErrorHandlerPrivate(ex, "Sorted", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
-        Finally
-            m_suppressSelectionChanged = False
-            m_sortCurrentRow = Nothing
-        End Try
-
-        MyBase.OnSorted(e)
-    End Sub
-
-    ''' <summary>
-    ''' Asked by the .NET grid for each pair (Mono's grid compares the shown text, or the numbers when
-    ''' every value is one, on its own). Whole numbers compare by value and after any text in the same
-    ''' column, check boxes False before True, and text alphabetically regardless of case.
-    ''' </summary>
-    Protected Overrides Sub OnSortCompare(ByVal e As DataGridViewSortCompareEventArgs)
-        MyBase.OnSortCompare(e)
-        If e.Handled Then Exit Sub
-
-        If TypeOf e.CellValue1 Is Long AndAlso TypeOf e.CellValue2 Is Long Then
-            e.SortResult = DirectCast(e.CellValue1, Long).CompareTo(DirectCast(e.CellValue2, Long))
-        ElseIf TypeOf e.CellValue1 Is Long Then
-            e.SortResult = 1
-        ElseIf TypeOf e.CellValue2 Is Long Then
-            e.SortResult = -1
-        ElseIf TypeOf e.CellValue1 Is Boolean AndAlso TypeOf e.CellValue2 Is Boolean Then
-            e.SortResult = DirectCast(e.CellValue1, Boolean).CompareTo(DirectCast(e.CellValue2, Boolean))
-        Else
-            e.SortResult = String.Compare(CellText(e.CellValue1), CellText(e.CellValue2), StringComparison.CurrentCultureIgnoreCase)
-        End If
-        e.Handled = True
     End Sub
 
 #End Region

@@ -29,11 +29,6 @@ Namespace ICSharpCode.TextEditor.Document
         ''' along with the text after it, so inserting at the caret leaves the caret after the
         ''' new text.</summary>
         Public Sub Insert(offset As Integer, text As String)
-            If offset < 0 OrElse offset > _box.Text.Length Then
-                Throw New ArgumentOutOfRangeException(NameOf(offset))
-            End If
-            If String.IsNullOrEmpty(text) Then Return
-
             Dim selStart As Integer = _box.SelectionStart
             Dim selEnd As Integer = selStart + SelectionLength(_box)
             _box.Select(offset, 0)

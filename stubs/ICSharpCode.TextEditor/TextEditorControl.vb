@@ -39,17 +39,6 @@ Namespace ICSharpCode.TextEditor
             _textArea = New TextAreaControl(_box)
         End Sub
 
-        ''' <summary>The border is drawn by the inner TextBox.</summary>
-        <DefaultValue(GetType(System.Windows.Forms.BorderStyle), "Fixed3D")>
-        Public Shadows Property BorderStyle As System.Windows.Forms.BorderStyle
-            Get
-                Return _box.BorderStyle
-            End Get
-            Set(value As System.Windows.Forms.BorderStyle)
-                _box.BorderStyle = value
-            End Set
-        End Property
-
         ' The Show* settings are kept only; a TextBox cannot draw these marks.
         <DefaultValue(False)> Public Property ShowEOLMarkers As Boolean
         <DefaultValue(False)> Public Property ShowSpaces As Boolean

@@ -12,7 +12,7 @@ Public Class StartTests
                          Assert.Equal(Today, g_installDate.Date)
                          Assert.False(g_isAppRegistered)
                          Assert.True(l_main.Visible)
-                         Assert.Equal("File", l_main.mnuFile.Text)
+                         Assert.StartsWith(clsJALDANIX.GetAppTitle(), l_main.Text)
                          Assert.True(l_main.mnuHelpEnterCode.Available)
                      End Sub)
     End Sub
