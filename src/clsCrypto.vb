@@ -116,15 +116,16 @@ Public Class clsCrypto
     End Function
 
 
+    ' The encrypted bytes travel as Base64 text, which keeps every byte; a code page would lose some.
     Public Shared Function EncryptAPI(ByRef a_data As String, Optional ByVal a_passphrase As String = m_ENCRYPTION_KEY) As String
         Dim arrayTemp As Byte()
         arrayTemp = EncryptAPI(StringToByteArray(a_data), a_passphrase)
-        Return ByteArrayToString(arrayTemp)
+        Return System.Convert.ToBase64String(arrayTemp)
     End Function
 
     Public Shared Function DecryptAPI(ByRef a_data As String, Optional ByVal a_passphrase As String = m_ENCRYPTION_KEY) As String
         Dim arrayTemp As Byte()
-        arrayTemp = DecryptAPI(StringToByteArray(a_data), a_passphrase)
+        arrayTemp = DecryptAPI(System.Convert.FromBase64String(a_data), a_passphrase)
         Return ByteArrayToString(arrayTemp)
     End Function
 

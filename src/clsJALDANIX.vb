@@ -112,7 +112,7 @@ Public Class clsJALDANIX
     Public Shared Function GetVBError(ByRef a_exception As Exception, ByVal a_module As String) As String
         Try
             GetVBError = ""
-            GetVBError += CStr(IIf(a_exception.Message.EndsWith(vbCr), a_exception.Message.Substring(0, a_exception.Message.Length - 1), a_exception.Message)) & vbCrLf
+            GetVBError += CStr(If(a_exception.Message.EndsWith(vbCr), a_exception.Message.Substring(0, a_exception.Message.Length - 1), a_exception.Message)) & vbCrLf
             If a_module <> "" Then GetVBError += "Error In " & a_module & vbCrLf
             ' The base exception's Source is preferred because the outer exception may be a
             ' wrapper.
@@ -387,10 +387,11 @@ Public Class clsJALDANIX
             l_ver = System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.Major
             Select Case System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor.ToString.Length
                 Case 0
-                Case 1, 2, 3
-                    ' For example, Major 2 and Minor 5 give 2.05, and Minor 1234 gives 2.1234.
+                Case 1, 2
+                    ' For example, Major 2 and Minor 5 give 2.05, Minor 123 gives 2.123 and
+                    ' Minor 1234 gives 2.1234.
                     l_ver += (System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor / 100)
-                Case 4
+                Case 3
                     l_ver += (System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor / 1000)
                 Case Else
                     l_ver += (System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor / 10000)
@@ -457,6 +458,8 @@ Public Class clsJALDANIX
             Dim l_position As Integer
             Dim l_hitLength As Integer
             l_hitLength = a_find.Length
+            ' An empty search text is found nowhere; IndexOf would find it at every position.
+            If l_hitLength = 0 Then Return 0
             l_position = a_text.IndexOf(a_find)
             While l_position >= cHIT_DISTANCE
                 l_occurrances += 1

@@ -62,20 +62,21 @@ Public Class clsZip
             'a_files may be a folder of files, or a single file
             For Each s_file As String In a_files
 
-                Dim compressedFileStream As FileStream
+                ' Read access only, so a read-only file or one that is open for reading is taken
+                ' too. Using closes the file even when the copy fails.
+                Using compressedFileStream As FileStream = File.OpenRead(s_file)
+                    'define new zip file entry based on stream 
+                    Dim zipEntry As New ZipEntry(Path.GetFileName(s_file))
+                    ' Entries are marked encrypted exactly when a password was set on the stream.
+                    zipEntry.IsCrypted = b_useEncryption
+                    zipEntry.CompressionMethod = CompressionMethod.Deflated
 
-                compressedFileStream = New FileStream(s_file, FileMode.Open)
-                'define new zip file entry based on stream 
-                Dim zipEntry As New ZipEntry(Path.GetFileName(s_file))
-                ' Entries are marked encrypted exactly when a password was set on the stream.
-                zipEntry.IsCrypted = b_useEncryption
-                zipEntry.CompressionMethod = CompressionMethod.Deflated
-
-                'add an entry
-                zipStream.PutNextEntry(zipEntry)
-                'copy source data into zip stream, converting it to the zip file
-                CopyStream(compressedFileStream, zipStream)
-                compressedFileStream.Close()
+                    'add an entry
+                    zipStream.PutNextEntry(zipEntry)
+                    'copy source data into zip stream, converting it to the zip file
+                    CopyStream(compressedFileStream, zipStream)
+                    compressedFileStream.Close()
+                End Using
                 zipStream.CloseEntry()
 
             Next
@@ -253,9 +254,9 @@ Public Class clsZip
             theEntry = zipStream.GetNextEntry
 
             ' The check runs only when a password was supplied, so forceDecryption alone
-            ' rejects nothing.
+            ' rejects nothing. An archive without entries is left to return Nothing below.
             If a_forceDecryption Then
-                If b_useEncryption AndAlso Not theEntry.IsCrypted Then
+                If b_useEncryption AndAlso theEntry IsNot Nothing AndAlso Not theEntry.IsCrypted Then
                     Throw New Exception("Invalid Decryption Password")
                 End If
 
@@ -351,7 +352,8 @@ Public Class clsZip
     Public Shared Sub UnzipFiles(ByVal a_zipfilename As String, ByVal a_destination As String, Optional ByRef a_unzippedFiles As List(Of String) = Nothing, Optional ByVal a_password As String = "", Optional ByVal a_forceDecryption As Boolean = False)
         Dim zipStream As ZipInputStream = Nothing
         Try
-            zipStream = New ZipInputStream(System.IO.File.Open(a_zipfilename, FileMode.Open))
+            ' Read access only, so a read-only archive or one on read-only media can be extracted.
+            zipStream = New ZipInputStream(System.IO.File.OpenRead(a_zipfilename))
             ' The caller's list is always replaced. It receives full paths in archive order,
             ' and directory entries are left out.
             a_unzippedFiles = New List(Of String)
@@ -400,11 +402,13 @@ Public Class clsZip
                     a_unzippedFiles.Add(sFinalFileName)
 
                     ' FileMode.Create overwrites a file of the same name in the destination.
-                    Dim fs = New FileStream(sFinalFileName, FileMode.Create)
+                    ' Using closes it even when the copy fails.
+                    Using fs = New FileStream(sFinalFileName, FileMode.Create)
 
-                    'Copy the compressed file to the output stream.
-                    CopyStream(zipStream, fs)
-                    fs.Close()
+                        'Copy the compressed file to the output stream.
+                        CopyStream(zipStream, fs)
+                        fs.Close()
+                    End Using
                 End If
                 theEntry = zipStream.GetNextEntry
 
