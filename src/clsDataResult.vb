@@ -135,7 +135,7 @@ Public Class clsDataResult
             Dim returnObject As Object
             returnObject = m_dataTable.Columns(a_columnName)
 
-            If IsDBNull(returnObject) Then
+            If returnObject Is Nothing OrElse IsDBNull(returnObject) Then
                 Return Nothing
             Else
                 Return m_dataTable.Columns(a_columnName).DataType
@@ -519,7 +519,7 @@ Public Class clsDataResult
         Get
 
             Dim columns As Integer = m_dataTable.Columns.Count
-            Dim returnStringArray(columns) As String
+            Dim returnStringArray(columns - 1) As String
             Dim count As Integer
 
             For count = 0 To columns - 1

@@ -40,10 +40,10 @@ Public Class clsDatabaseODBC
             If a_sql Is Nothing Then
                 a_sql = "[nothing]"
             End If
-            ' Only an exact OdbcException match takes this branch. m_errorSource is set only in
-            ' the Else branch, so after an ODBC error it keeps its earlier value.
+            ' Only an exact OdbcException match takes this branch.
             If a_exception.GetType.FullName = "System.Data.Odbc.OdbcException" Then
                 Dim exp As OdbcException = DirectCast(a_exception, OdbcException)
+                m_errorSource = exp.Source & " [" & a_exception.GetType.FullName & "]"
 
                 m_errorMessage = ""
                 For ndx As Integer = 0 To exp.Errors.Count - 1
@@ -292,12 +292,16 @@ Public Class clsDatabaseODBC
             'Close the adapter
             If Not (m_dbLastAdapter Is Nothing) Then
                 m_dbLastAdapter.Dispose()
+                m_dbLastAdapter = Nothing
             End If
 
             'Dispose of any unrolled transaction
+            ' A transaction still open is rolled back, so after the next Connect none counts as open.
+            RollbackTransaction(False)
             If Not (m_dbTransaction Is Nothing) Then
                 ' A transaction still open at close is disposed here without a commit.
                 m_dbTransaction.Dispose()
+                m_dbTransaction = Nothing
             End If
 
             'Close the connection

@@ -35,7 +35,11 @@ Public Class clsDatabaseOleDB
     Public Overrides Function Close() As Boolean
         Try
             If (m_dbLastAdapter IsNot Nothing) Then m_dbLastAdapter.Dispose()
+            m_dbLastAdapter = Nothing
+            ' A transaction still open is rolled back, so after the next Connect none counts as open.
+            Me.RollbackTransaction(False)
             If (m_dbTransaction IsNot Nothing) Then m_dbTransaction.Dispose()
+            m_dbTransaction = Nothing
             If (m_dbConnection IsNot Nothing) Then
                 m_dbConnection.Close()
                 m_dbConnection.Dispose()

@@ -9,9 +9,10 @@ Partial Public Class clsDatabasePostgreSQL
 
     Public Overrides Function AddQuotes(ByVal a_value As String) As String
         Try
-            ' Both single quotes and backslashes are doubled. For example, O'B\x becomes
-            ' 'O''B\\x'. A Nothing value throws and returns "" after the error is recorded.
-            Return "'" & a_value.Replace("'", "''").Replace("\", "\\") & "'"
+            ' Single quotes are doubled. A backslash stays as it is, because the server takes it
+            ' literally (standard_conforming_strings, on by default). For example, O'B\x becomes
+            ' 'O''B\x'. A Nothing value throws and returns "" after the error is recorded.
+            Return "'" & a_value.Replace("'", "''") & "'"
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "AddQuotes")
             Return ""
@@ -64,15 +65,21 @@ Partial Public Class clsDatabasePostgreSQL
             ' connection.
             If Not m_dbLastAdapter Is Nothing Then
                 m_dbLastAdapter.Dispose()
+                m_dbLastAdapter = Nothing
             End If
 
+            ' A transaction still open is rolled back, so after the next Connect none counts as open.
+            RollbackTransaction(False)
             If Not m_dbTransaction Is Nothing Then
                 m_dbTransaction.Dispose()
+                m_dbTransaction = Nothing
             End If
 
             If Not m_dbConnection Is Nothing Then
                 m_dbConnection.Close()
                 m_dbConnection.Dispose()
+                ' A disposed connection cannot open again, so the next Connect gets a new one.
+                m_dbConnection = New Npgsql.NpgsqlConnection()
             End If
             Return True
         Catch ex As Exception

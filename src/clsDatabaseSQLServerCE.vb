@@ -103,13 +103,19 @@ Public Class clsDatabaseSqlServerCe
             ' The adapter and transaction are disposed before the connection is closed.
             If Not Me.m_dbLastAdapter Is Nothing Then
                 Me.m_dbLastAdapter.Dispose()
+                Me.m_dbLastAdapter = Nothing
             End If
+            ' A transaction still open is rolled back, so after the next Connect none counts as open.
+            Me.RollbackTransaction(False)
             If Not Me.m_dbTransaction Is Nothing Then
                 Me.m_dbTransaction.Dispose()
+                Me.m_dbTransaction = Nothing
             End If
             If Not Me.m_dbConnection Is Nothing Then
                 Me.m_dbConnection.Close()
                 Me.m_dbConnection.Dispose()
+                ' A disposed connection cannot open again, so the next Connect gets a new one.
+                Me.m_dbConnection = New SqlCeConnection()
             End If
 
             Return True

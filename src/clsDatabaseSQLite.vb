@@ -26,13 +26,19 @@ Public Class clsDatabaseSQLite
 
       If Not m_dbLastAdapter Is Nothing Then
         m_dbLastAdapter.Dispose()
+        m_dbLastAdapter = Nothing
       End If
+      ' A transaction still open is rolled back, so after the next Connect none counts as open.
+      RollbackTransaction(False)
       If Not m_dbTransaction Is Nothing Then
         m_dbTransaction.Dispose()
+        m_dbTransaction = Nothing
       End If
       If Not m_dbConnection Is Nothing Then
         m_dbConnection.Close()
         m_dbConnection.Dispose()
+        ' A disposed connection cannot open again, so the next Connect or OpenDb gets a new one.
+        m_dbConnection = New SQLiteConnection
       End If
       Return True
     Catch ex As Exception
@@ -102,6 +108,8 @@ Public Class clsDatabaseSQLite
       ' branch.
       If a_exception.GetType.FullName = "System.Data.SQLite.SQLiteException" Then
         Dim l_sqlException As SQLiteException = CType(a_exception, SQLiteException)
+        m_nativeDBError = l_sqlException.ErrorCode
+        m_errorSource = l_sqlException.Source & " [" & a_exception.GetType.FullName & "]"
         m_errorMessage = ""
         m_errorMessage += l_sqlException.Message & vbNewLine
         m_errorMessage += "Native Error Code: " & l_sqlException.ErrorCode.ToString & vbNewLine

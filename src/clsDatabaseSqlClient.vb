@@ -513,8 +513,12 @@ Public Class clsDatabaseSqlClient
 
             ' Clean up the transaction and connection
             If m_dbLastAdapter IsNot Nothing Then m_dbLastAdapter.Dispose()
-            ' Disposing a transaction that was never committed rolls it back.
+            m_dbLastAdapter = Nothing
+            ' A transaction still open is rolled back, so after the next Connect none counts as open.
+            ' Disposing a transaction that was never committed rolls it back too.
+            RollbackTransaction(False)
             If m_dbTransaction IsNot Nothing Then m_dbTransaction.Dispose()
+            m_dbTransaction = Nothing
 
             If m_dbConnection IsNot Nothing Then
                 m_dbConnection.Close()

@@ -59,8 +59,9 @@ Public Class clsSQLBuilder
                     Dim l_value As String = Me.Value
 
                     'Set to fixed precision
-                    If Me.DataType = SQLDataTypes.Numeric Then
-                        ' Accepts accounting-style text: "($1,234.50)" becomes "-1234.50".
+                    If Me.DataType = SQLDataTypes.Numeric AndAlso l_value IsNot Nothing Then
+                        ' Accepts accounting-style text: "($1,234.50)" becomes "-1234.50". A missing
+                        ' value is left to become NULL below.
                         l_value = l_value.Replace(",", "")
                         l_value = l_value.Replace("$", "")
                         If l_value.StartsWith("(") = True AndAlso l_value.EndsWith(")") = True Then

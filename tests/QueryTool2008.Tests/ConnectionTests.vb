@@ -60,6 +60,22 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
+    Public Sub TheSqlBuilderWritesNullForANumberWithoutValueAndADataResultReadsByColumn()
+        Dim l_builder As New clsSQLBuilder("connections")
+        l_builder.AddColumn("connection_id", "7", clsSQLBuilder.SQLDataTypes.Numeric, True)
+        l_builder.AddColumn("custom_port_number", Nothing, clsSQLBuilder.SQLDataTypes.Numeric)
+        Assert.EndsWith("VALUES (7, NULL)", l_builder.BuildInsertSQL())
+
+        Dim l_result As New clsDataResult()
+        l_result.DataTable.Columns.Add("connection_id", GetType(Integer))
+        l_result.DataTable.Columns.Add("connection_description")
+        l_result.DataTable.Rows.Add(7, "my file")
+        Assert.Equal({"7", "my file"}, l_result.ItemStringArray(0))
+        Assert.Equal(GetType(Integer), l_result.ColumnType("connection_id"))
+        Assert.Null(l_result.ColumnType("no_such_column"))
+    End Sub
+
+    <Fact>
     Public Sub EachDatabaseTypeConnectsListsItsTablesAndShowsItsState()
         Dim l_main As frmMain = TestHost.MainForm()
         Dim l_ceFile As String = IO.Path.Combine(TestHost.DataFolder, "ce.sdf")
@@ -89,6 +105,24 @@ Public Class ConnectionTests
                              l_main.mnuDatabaseInfo.PerformClick()
                          End Sub)
             Assert.Contains("State: Open", l_info)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ADatabaseClosedInATransactionConnectsAgainAndRunsCommands()
+        TestHost.MainForm()
+        Dim l_file As String = IO.Path.Combine(TestHost.DataFolder, "reconnect.db")
+        For Each l_database As clsDatabase In {New clsDatabasePostgreSQL() With {.ConnectString = "Host=127.0.0.1;Port=" & TestHost.PgPort & ";Username=postgres;Database=postgres"},
+                                              New clsDatabaseSQLite() With {.ConnectString = "Data Source=" & l_file & ";Version=3;"},
+                                              New clsDatabaseSqlServerCe() With {.ConnectString = "Data Source=" & l_file},
+                                              New clsDatabaseODBC() With {.ConnectString = "Driver={PostgreSQL Unicode};Server=127.0.0.1;Port=" & TestHost.PgPort & ";Database=postgres;Uid=postgres;"}}
+            Assert.True(l_database.Connect(), l_database.ErrorMessage)
+            Assert.True(l_database.StartTransaction())
+            Assert.True(l_database.Close())
+
+            Assert.True(l_database.Connect(), l_database.ErrorMessage)
+            Assert.False(l_database.InTransaction)
+            Assert.True(l_database.ExecuteSQLBatch(New List(Of String) From {"SELECT 1"}), l_database.ErrorMessage)
         Next
     End Sub
 
