@@ -598,12 +598,14 @@ Partial Public Class frmMain
                     strTemp = ""
                 End If
             Else
-                strTemp = CStr(objValue)
+                ' CStr takes no Guid, so a uniqueidentifier gives its own text.
+                strTemp = If(TypeOf objValue Is Guid, objValue.ToString(), CStr(objValue))
             End If
 
             If nDelimiterType = DelimiterType.CommaDelimited Then
+                ' A quote inside the value is doubled, so the field ends at its closing quote.
                 strStringBuilder.Append(""""c)
-                strStringBuilder.Append(strTemp)
+                strStringBuilder.Append(strTemp.Replace("""", """"""))
                 strStringBuilder.Append(""""c)
                 strStringBuilder.Append(","c)
             ElseIf nDelimiterType = DelimiterType.TabDelimited Then
@@ -611,7 +613,8 @@ Partial Public Class frmMain
                 strStringBuilder.Append(vbTab)
             Else
                 Select Case sDataType
-                    Case "String"
+                    ' Text, characters and uniqueidentifiers are written as quoted literals.
+                    Case "String", "Char", "Guid"
                         strStringBuilder.Append(g_database.AddQuotes(strTemp))
                     Case "Date", "DateTime"
                         strStringBuilder.Append(g_database.GetDateTime(strTemp))
@@ -631,6 +634,8 @@ Partial Public Class frmMain
             End If
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "AppendLineValue", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
+            ' The value is left empty, but its delimiter still follows for the caller to remove.
+            strStringBuilder.Append(If(nDelimiterType = DelimiterType.TabDelimited, vbTab, ","))
         End Try
     End Sub
 

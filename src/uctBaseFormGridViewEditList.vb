@@ -122,8 +122,10 @@ Public Class uctBaseFormGridViewEditList
 
         Try
 
-            ' After opening, the screen starts in Add mode with defaults filled in.
+            ' After opening, the screen starts in Add mode with defaults filled in, and no row
+            ' is being edited, so a click on any row loads it.
             Me.EditListOpenMode = uctBaseForm.EditOpenModes.Add
+            Me.EditRow = -1
             RaiseEvent SetDefaults()
 
             RaiseEnableButtons(True)

@@ -162,6 +162,7 @@ Public Class uctConnectionsEditList
       End If
       clsJALDANIX.UseWaitCursor = False
     Catch ex As Exception
+      clsJALDANIX.UseWaitCursor = False
       ErrorHandlerPrivate(ex, "Retrieve", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
       clsJALDANIX.SetStatus("Retrieve Error")
     Finally

@@ -122,6 +122,7 @@ Public Class uctSampleEditList
             clsJALDANIX.UseWaitCursor = False
 
         Catch err As Exception
+            clsJALDANIX.UseWaitCursor = False
             ErrorHandlerPrivate(err, "Retrieve", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
             clsJALDANIX.SetStatus("Retrieve Error")
         Finally

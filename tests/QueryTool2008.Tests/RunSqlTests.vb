@@ -180,6 +180,7 @@ Public Class RunSqlTests
         Dim l_comma, l_tab, l_sql As String
         Try
             Settings.ExportColumnNames = True
+            Go("UPDATE " & l_table & " SET name = 'p""e\ar' WHERE id = 2")
             ' On two lines, as the editor gives them (LF).
             Go("SELECT *" & vbLf & "FROM " & l_table & " WHERE id < 3 ORDER BY id")
             l_comma = AnswerSaveFile("txt")
@@ -192,14 +193,22 @@ Public Class RunSqlTests
             Settings.ExportColumnNames = l_old
         End Try
 
-        Assert.Equal("""id"",""name"",""price""" & vbCrLf & """1"",""apple"",""1.5""" & vbCrLf & """2"",""pear"",""2""", IO.File.ReadAllText(l_comma))
-        Assert.Equal("id" & vbTab & "name" & vbTab & "price" & vbCrLf & "1" & vbTab & "apple" & vbTab & "1.5" & vbCrLf & "2" & vbTab & "pear" & vbTab & "2", IO.File.ReadAllText(l_tab))
+        Assert.Equal("""id"",""name"",""price""" & vbCrLf & """1"",""apple"",""1.5""" & vbCrLf & """2"",""p""""e\ar"",""2""", IO.File.ReadAllText(l_comma))
+        Assert.Equal("id" & vbTab & "name" & vbTab & "price" & vbCrLf & "1" & vbTab & "apple" & vbTab & "1.5" & vbCrLf & "2" & vbTab & "p""e\ar" & vbTab & "2", IO.File.ReadAllText(l_tab))
         Assert.StartsWith("INSERT INTO " & l_table & " (id, name, price)" & vbCrLf & "VALUES (1,'apple',1.5);", IO.File.ReadAllText(l_sql))
 
         Go("DELETE FROM " & l_table)
         Go(IO.File.ReadAllText(l_sql))
         Assert.Equal("2", Scalar("SELECT COUNT(*) FROM " & l_table))
-        Assert.Equal("pear", Scalar("SELECT name FROM " & l_table & " WHERE id = 2"))
+        Assert.Equal("p""e\ar", Scalar("SELECT name FROM " & l_table & " WHERE id = 2"))
+
+        If a_type = "PostgreSQL" Then
+            ' A uniqueidentifier (uuid) and a single character ("char") are quoted like text.
+            Go("SELECT CAST('a0eebc99-9c0b-4ef8-bb6d-6bb9bd380a11' AS uuid) AS code, CAST('x' AS ""char"") AS mark FROM " & l_table & " WHERE id = 1")
+            l_sql = AnswerSaveFile("sql")
+            TestHost.Run(Sub() g_frmMain.mnuExportSqlFile.PerformClick())
+            Assert.EndsWith("VALUES ('a0eebc99-9c0b-4ef8-bb6d-6bb9bd380a11','x');", IO.File.ReadAllText(l_sql).TrimEnd())
+        End If
         Assert.Empty(TestHost.UnexpectedDialogs)
     End Sub
 
