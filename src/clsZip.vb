@@ -75,7 +75,6 @@ Public Class clsZip
                     zipStream.PutNextEntry(zipEntry)
                     'copy source data into zip stream, converting it to the zip file
                     CopyStream(compressedFileStream, zipStream)
-                    compressedFileStream.Close()
                 End Using
                 zipStream.CloseEntry()
 
@@ -407,7 +406,6 @@ Public Class clsZip
 
                         'Copy the compressed file to the output stream.
                         CopyStream(zipStream, fs)
-                        fs.Close()
                     End Using
                 End If
                 theEntry = zipStream.GetNextEntry
