@@ -43,19 +43,15 @@ Public Class clsDataResult
 
         Get
 
-            Dim rowCount_Returned As Integer
-
             Try
 
-                rowCount_Returned = m_dataTable.Rows.Count
+                Return m_dataTable.Rows.Count
 
             Catch ex As Exception
 
-                rowCount_Returned = -1
+                Return -1
 
             End Try
-
-            Return rowCount_Returned
 
         End Get
 
@@ -64,27 +60,23 @@ Public Class clsDataResult
     Public ReadOnly Property ColumnCount() As Integer
         Get
 
-            Dim columnCount_Returned As Integer
-
             Try
 
                 If m_dataTable Is Nothing Then
 
-                    columnCount_Returned = -1
+                    Return -1
 
                 Else
 
-                    columnCount_Returned = m_dataTable.Columns.Count
+                    Return m_dataTable.Columns.Count
 
                 End If
 
             Catch ex As Exception
 
-                columnCount_Returned = -1
+                Return -1
 
             End Try
-
-            Return columnCount_Returned
 
         End Get
     End Property
@@ -463,41 +455,31 @@ Public Class clsDataResult
 
     Public Function ItemBit(ByVal a_rowNumber As Integer, ByVal a_columnName As String, Optional ByRef a_fieldFound As Boolean = True) As Integer
 
-        Dim result_ItemBit As Integer
-
         ' Matches only the exact text "True", so "true", "1" or "Y" give 0; ItemBoolean is the
         ' looser reading.
         If Me.Item(a_rowNumber, a_columnName) = True.ToString Then
 
-            result_ItemBit = 1
+            Return 1
 
         Else
 
-            result_ItemBit = 0
+            Return 0
 
         End If
-
-
-        Return result_ItemBit
 
     End Function
 
     Public Function ItemBit(ByVal a_rowNumber As Integer, ByVal a_columnNumber As Integer, Optional ByRef a_fieldFound As Boolean = True) As Integer
 
-        Dim result_ItemBit As Integer
-
         If Me.Item(a_rowNumber, a_columnNumber) = True.ToString Then
 
-            result_ItemBit = 1
+            Return 1
 
         Else
 
-            result_ItemBit = 0
+            Return 0
 
         End If
-
-
-        Return result_ItemBit
 
     End Function
 

@@ -12,32 +12,27 @@ Public Class clsDataSubSet
 
     ReadOnly Property RowCount() As Integer
         Get
-            Dim lngReturnValue As Integer
             Try
                 ' An empty array has upper bound -1 and gives 0 rows. A Nothing array throws and
                 ' gives -1.
-                lngReturnValue = m_dataRows.GetUpperBound(0) + 1
+                Return m_dataRows.GetUpperBound(0) + 1
             Catch ex As Exception
-                lngReturnValue = -1
+                Return -1
             End Try
-            Return lngReturnValue
         End Get
     End Property
     ReadOnly Property ColumnCount() As Integer
         Get
-            Dim lngReturnValue As Integer
             Try
                 If m_dataRows Is Nothing Then
-                    lngReturnValue = -1
-                    Return lngReturnValue
+                    Return -1
                 End If
                 ' An empty array throws here, so ColumnCount gives -1 both for Nothing and for no
                 ' rows.
-                lngReturnValue = m_dataRows(0).Table.Columns.Count
+                Return m_dataRows(0).Table.Columns.Count
             Catch ex As Exception
-                lngReturnValue = -1
+                Return -1
             End Try
-            Return lngReturnValue
         End Get
     End Property
 
@@ -230,16 +225,13 @@ Public Class clsDataSubSet
     End Function
 
     Private Function ValLongPrivate(ByVal a_value As Object, Optional ByVal a_errorReturn As Long = 0) As Long
-        Dim lngReturnValue As Long
         Try
-            lngReturnValue = Convert.ToInt64(a_value)
+            Return Convert.ToInt64(a_value)
         Catch ex As Exception
-            lngReturnValue = a_errorReturn
+            Return a_errorReturn
         End Try
-        Return lngReturnValue
     End Function
     Private Shared Function ValBooleanPrivate(ByVal a_value As String) As Boolean
-        Dim blnReturnValue As Boolean
         Try
             If a_value Is Nothing Then Return False
             a_value = a_value.Trim.ToUpper
@@ -250,14 +242,13 @@ Public Class clsDataSubSet
                     a_value.StartsWith("Y") OrElse _
                     a_value.StartsWith("X") OrElse _
                     (a_value = "-1") Then
-                blnReturnValue = True
+                Return True
             Else
-                blnReturnValue = False
+                Return False
             End If
         Catch ex As Exception
-            blnReturnValue = False
+            Return False
         End Try
-        Return blnReturnValue
     End Function
 
 End Class
