@@ -157,22 +157,22 @@ Public Class clsDatabaseODBC
     End Function
 
     Protected Overrides Function ExecuteSQLPrivate(ByRef a_sql As String) As Boolean
-        Dim m_dbCommand As OdbcCommand = Nothing
+        Dim dbCommand As OdbcCommand = Nothing
 
         Try
 
             ' m_dbTransaction is Nothing outside a transaction. ADO.NET requires a command on a
             ' connection with a pending local transaction to carry that transaction.
-            m_dbCommand = New OdbcCommand(a_sql, m_dbConnection, m_dbTransaction)
-            m_dbCommand.CommandTimeout = CommandTimeOut
+            dbCommand = New OdbcCommand(a_sql, m_dbConnection, m_dbTransaction)
+            dbCommand.CommandTimeout = CommandTimeOut
 
-            m_rowsAffected = m_dbCommand.ExecuteNonQuery()
-            m_dbCommand.Dispose()
+            m_rowsAffected = dbCommand.ExecuteNonQuery()
+            dbCommand.Dispose()
             Return True
 
         Catch exp As Exception
-            If Not (m_dbCommand Is Nothing) Then
-                m_dbCommand.Dispose()
+            If Not (dbCommand Is Nothing) Then
+                dbCommand.Dispose()
             End If
             ErrorHandlerPrivate(exp, "ExecuteSQL", a_sql)
             Return False
@@ -180,36 +180,36 @@ Public Class clsDatabaseODBC
     End Function
 
     Public Overrides Function GetDataTable(ByVal a_sql As String, ByRef a_dataTable As DataTable) As Long
-        Dim m_dbCommand As OdbcCommand = Nothing
-        Dim m_dbAdapter As OdbcDataAdapter = Nothing
+        Dim dbCommand As OdbcCommand = Nothing
+        Dim dbAdapter As OdbcDataAdapter = Nothing
         Dim rowCount As Long
 
         Try
-            m_dbCommand = New OdbcCommand(a_sql, m_dbConnection, m_dbTransaction)
-            m_dbAdapter = New OdbcDataAdapter
+            dbCommand = New OdbcCommand(a_sql, m_dbConnection, m_dbTransaction)
+            dbAdapter = New OdbcDataAdapter
             ' The table is replaced before the fill. On failure the caller gets this new, possibly
             ' partly filled table along with -1.
             a_dataTable = New DataTable
 
-            m_dbCommand.CommandTimeout = CommandTimeOut
+            dbCommand.CommandTimeout = CommandTimeOut
 
-            m_dbAdapter.SelectCommand = m_dbCommand
+            dbAdapter.SelectCommand = dbCommand
             ' Notifications, index upkeep and constraint checks are suspended until EndLoadData.
             a_dataTable.BeginLoadData()
-            rowCount = m_dbAdapter.Fill(a_dataTable)
+            rowCount = dbAdapter.Fill(a_dataTable)
             a_dataTable.EndLoadData()
 
-            m_dbAdapter.Dispose()
-            m_dbCommand.Dispose()
+            dbAdapter.Dispose()
+            dbCommand.Dispose()
 
             Return rowCount
 
         Catch exp As Exception
-            If Not (m_dbAdapter Is Nothing) Then
-                m_dbAdapter.Dispose()
+            If Not (dbAdapter Is Nothing) Then
+                dbAdapter.Dispose()
             End If
-            If Not (m_dbCommand Is Nothing) Then
-                m_dbCommand.Dispose()
+            If Not (dbCommand Is Nothing) Then
+                dbCommand.Dispose()
             End If
             ErrorHandlerPrivate(exp, "GetDataTable", a_sql)
             Return -1
