@@ -350,7 +350,7 @@ Public Class clsDatabaseOleDB
             ' The parameter size is the byte count of the image. If a_bytes is Nothing, this line
             ' throws, and the method returns False through the handler.
             dbCommand.Parameters.Add("@Data", OleDb.OleDbType.Binary, _
-             a_bytes.Length).Value = CType(a_bytes, Object)
+             a_bytes.Length).Value = a_bytes
             dbCommand.ExecuteNonQuery()
             dbCommand.Dispose()
 

@@ -408,7 +408,7 @@ Public Class clsDatabaseSqlServerCe
             ' a_dataTable was replaced before the fill, so on failure the caller gets a new table
             ' rather than the one passed in. BeginLoadData suspends notifications, index upkeep
             ' and constraints during the fill, and EndLoadData checks them again.
-            Dim ReturnValue As Long = dbAdapter.Fill(CType(a_dataTable, DataTable))
+            Dim ReturnValue As Long = dbAdapter.Fill(a_dataTable)
             a_dataTable.EndLoadData()
 
             ' Dispose of the data adapter and the SQL Command Object
@@ -475,11 +475,9 @@ Public Class clsDatabaseSqlServerCe
                 Me.m_dbLastAdapter = Nothing
             End Try
 
-            ' Fill the data table using the data adapter
-            Dim ReturnValue As Long = dbAdapter.Fill(CType(a_dataTable, DataTable))
-            ' If Fill throws, m_dbLastAdapter may still point at this adapter, and the caller gets
-            ' -1.
-            Return ReturnValue
+            ' Fill the data table using the data adapter. If Fill throws, m_dbLastAdapter may still
+            ' point at this adapter, and the caller gets -1.
+            Return dbAdapter.Fill(a_dataTable)
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "GetDataTableUpdatable", a_sql)
             Return -1
@@ -671,7 +669,7 @@ Public Class clsDatabaseSqlServerCe
                 info.Append("Database: " & m_dbConnection.Database & vbNewLine)
             End If
             info.Append("Connection Timeout: " & m_dbConnection.ConnectionTimeout.ToString() & vbNewLine)
-            info.Append("Connection Type: " & CType(Me.m_dbConnection, Object).GetType().AssemblyQualifiedName.ToString() & vbNewLine)
+            info.Append("Connection Type: " & Me.m_dbConnection.GetType().AssemblyQualifiedName.ToString() & vbNewLine)
             ' The connection string goes through RemoveConnectStingPassword before it is shown.
             info.Append("Connection String: " & Me.RemoveConnectStingPassword(Me.m_dbConnection.ConnectionString) & vbNewLine)
             info.Append("State: " & m_dbConnection.State.ToString() & vbNewLine)
@@ -706,7 +704,7 @@ Public Class clsDatabaseSqlServerCe
             tableSchema = New DataTable()
 
             ' Fill the data table using the data adapter
-            tableAdapter.Fill(CType(tableSchema, DataTable))
+            tableAdapter.Fill(tableSchema)
 
             ' Dump the table and column information to the output
             Dim rowIndex As Integer

@@ -184,7 +184,7 @@ Public Class uctConnectionsEditList
       For iIndex = 0 To m_tabPages.Count - 1
         ' m_tabPages holds every page, including those not currently in tabConnectionType, so each
         ' page is cleared separately.
-        ClearAllControls(CType(m_tabPages.Item(iIndex), Control), "cboDatabase_Type")
+        ClearAllControls(m_tabPages.Item(iIndex), "cboDatabase_Type")
       Next
 
       txtConnection_Description.Focus()
