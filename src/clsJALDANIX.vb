@@ -112,7 +112,7 @@ Public Class clsJALDANIX
     Public Shared Function GetVBError(ByRef a_exception As Exception, ByVal a_module As String) As String
         Try
             GetVBError = ""
-            GetVBError += CStr(If(a_exception.Message.EndsWith(vbCr), a_exception.Message.Substring(0, a_exception.Message.Length - 1), a_exception.Message)) & vbCrLf
+            GetVBError += If(a_exception.Message.EndsWith(vbCr), a_exception.Message.Substring(0, a_exception.Message.Length - 1), a_exception.Message) & vbCrLf
             If a_module <> "" Then GetVBError += "Error In " & a_module & vbCrLf
             ' The base exception's Source is preferred because the outer exception may be a
             ' wrapper.
@@ -477,7 +477,6 @@ Public Class clsJALDANIX
 #Region "Measuring Test"
     Public Shared Function GetWrappedText(ByVal a_text As String, ByVal a_width As Integer, ByRef a_drawFont As Font, Optional ByRef a_height As Single = 0, Optional ByVal a_getSumOfLineHeight As Boolean = True, Optional ByVal a_addWrapChars As String = "") As String
         Dim l_sb As StringBuilder
-        Dim l_result As String
         Dim l_lineCount As Integer
         Dim l_words As StringBuilder
         Dim l_size As New SizeF
@@ -657,7 +656,7 @@ Public Class clsJALDANIX
         If m_asmName Is Nothing Then
             ' Takes the first dot-separated part of the entry point type's full name, and caches
             ' it after the first call.
-            m_asmName = System.Reflection.Assembly.GetExecutingAssembly.EntryPoint.ReflectedType.ToString.Split(CChar("."))(0)
+            m_asmName = System.Reflection.Assembly.GetExecutingAssembly.EntryPoint.ReflectedType.ToString.Split("."c)(0)
         End If
         Return m_asmName
     End Function
@@ -696,7 +695,7 @@ Public Class clsJALDANIX
     End Function
     Public Function IdealTextForeColor(ByVal a_backColor As System.Drawing.Color) As System.Drawing.Color
         ' Counting the perceptive luminance - human eye favors green color...
-        Dim l_luminance As Integer = Convert.ToInt32((CType(a_backColor.R, Double) * 0.299) + (CType(a_backColor.G, Double) * 0.587) + (CType(a_backColor.B, Double) * 0.114))
+        Dim l_luminance As Integer = Convert.ToInt32((a_backColor.R * 0.299) + (a_backColor.G * 0.587) + (a_backColor.B * 0.114))
         ' Black is used when luminance is above 150. For example, yellow (255,255,0) gives 226 and
         ' black text, while blue (0,0,255) gives 29 and white text.
         Return CType(IIf(255 - l_luminance < 105, Color.Black, Color.White), System.Drawing.Color)
@@ -707,7 +706,7 @@ Public Class clsJALDANIX
             Dim l_server As String = Environment.GetEnvironmentVariable("logonserver")
             ' LOGONSERVER starts with two backslashes, which are removed before the DNS lookup. A
             ' missing variable or a failed lookup returns False.
-            Dim l_entry As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(l_server.Remove(0, 2))
+            System.Net.Dns.GetHostEntry(l_server.Remove(0, 2))
             Return True
         Catch
             Return False
