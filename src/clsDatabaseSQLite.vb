@@ -170,8 +170,6 @@ Public Class clsDatabaseSQLite
   ''' returns False, the default value of the Boolean.
   ''' </summary>
   Public Overrides Function Connect() As Boolean
-    Dim l_error As Boolean = False
-
     Try
       If m_dbConnection.State <> ConnectionState.Closed Then
         m_errorMessage = "The database is not closed."

@@ -60,7 +60,6 @@ Public Class clsDatabaseUpdates
     ''' <remarks>This function is an integral part of the software upgrade process and is dependant on many other functions.  Please test thoroughly!  Please update the Application Database Version when necessary.</remarks>
     Private Shared Function UpdateAppDatabase(ByVal CurrentVersion As Integer, ByRef a_database As clsDatabaseSQLite) As Boolean
         Dim SQLB As New List(Of String)
-        Dim ErrorMessage As New System.Text.StringBuilder()
 
         Try
             ' Check for a version mismatch
@@ -73,7 +72,7 @@ Public Class clsDatabaseUpdates
             UpdateDbVersion1(SQLB, CurrentVersion)
 
             ' Increment the Version only when necessary
-            SQLB.Add("UPDATE " & "application_settings" & " SET " & "setting_value" & " = " & a_database.AddQuotes(g_AppDatabaseVersion.ToString()) & " WHERE " & "setting_name" & " = 'database_version'")
+            SQLB.Add("UPDATE application_settings SET setting_value = " & a_database.AddQuotes(g_AppDatabaseVersion.ToString()) & " WHERE setting_name = 'database_version'")
 
             ' The schema statements and the version update run as one batch, with the version
             ' update last. The stored version is always g_AppDatabaseVersion, whatever version the
