@@ -1624,7 +1624,7 @@ Partial Public Class frmMain
                 End If
             End With
 
-            l_lines = a_textBox.Text.Split(ChrW(10))
+            l_lines = a_textBox.Text.Split(ControlChars.Lf)
             For i As Integer = l_firstLine To l_lastLine
                 If a_comment Then
                     l_lines(i) = "--" & l_lines(i)
@@ -1632,8 +1632,8 @@ Partial Public Class frmMain
                     l_lines(i) = l_lines(i).Remove(l_lines(i).IndexOf("--"), 2)
                 End If
             Next
-            a_textBox.Text = String.Join(ChrW(10), l_lines)
-            a_textBox.ActiveTextAreaControl.SelectionManager.SetSelection(New Point(0, l_firstLine), New Point(l_lines(l_lastLine).TrimEnd(ChrW(13)).Length, l_lastLine))
+            a_textBox.Text = String.Join(ControlChars.Lf, l_lines)
+            a_textBox.ActiveTextAreaControl.SelectionManager.SetSelection(New Point(0, l_firstLine), New Point(l_lines(l_lastLine).TrimEnd(ControlChars.Cr).Length, l_lastLine))
 
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "CommentLines", True, "", clsJALDANIX.ErrorModes.ErrorMode, "")
@@ -1707,14 +1707,14 @@ Partial Public Class frmMain
     ''' Drops everything from a_marker to the end of each line.
     ''' </summary>
     Private Sub RemoveSingleLineComments(ByRef a_sql As String, ByVal a_marker As String)
-        Dim l_lines() As String = a_sql.Split(ChrW(10))
+        Dim l_lines() As String = a_sql.Split(ControlChars.Lf)
         Dim l_pos As Integer
 
         For i As Integer = 0 To l_lines.Length - 1
             l_pos = l_lines(i).IndexOf(a_marker)
             If l_pos >= 0 Then l_lines(i) = l_lines(i).Substring(0, l_pos)
         Next
-        a_sql = String.Join(ChrW(10), l_lines)
+        a_sql = String.Join(ControlChars.Lf, l_lines)
     End Sub
 
     Private Sub btnRetrieveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRetrieveAll.Click
