@@ -248,7 +248,7 @@ Public Class frmSqlBuilder
             btnSQL4_2.Click, btnSQL4_3.Click, btnSQL4_4.Click, btnSQL4_5.Click, btnSQL4_6.Click, _
             btnSQL5_1.Click, btnSQL5_2.Click, btnSQL5_3.Click, btnSQL5_4.Click, btnSQL5_5.Click, _
             btnSQL5_6.Click
-        Dim fSimulateF5 As Boolean = False
+        Dim fInsertTableName As Boolean = False
         Try
             Dim textToInsert As String
 
@@ -264,12 +264,12 @@ Public Class frmSqlBuilder
                     ' Special insertions to insert and activate to the commands
                 Case "SELECT * FROM"
                     textToInsert = "SELECT * FROM"
-                    fSimulateF5 = True
+                    fInsertTableName = True
                 Case "COUNT(*) FROM"
                     ' The button's label is shorter than what it inserts; the SELECT is added
                     ' here.
                     textToInsert = "SELECT COUNT(*) FROM"
-                    fSimulateF5 = True
+                    fInsertTableName = True
             End Select
 
             ' A blank or whitespace-only button text inserts nothing and skips the caret moves and
@@ -290,7 +290,7 @@ Public Class frmSqlBuilder
                 txtSQL.ActiveTextAreaControl.Caret.Position = txtSQL.Document.OffsetToPosition(txtSQL.ActiveTextAreaControl.Caret.Offset + 1)
             End If
 
-            If fSimulateF5 Then
+            If fInsertTableName Then
                 ' This inserts the selected table's name after the keyword, e.g. "SELECT * FROM"
                 ' followed by the name of table orders. The handler never reads its event
                 ' arguments, so passing Nothing is allowed.

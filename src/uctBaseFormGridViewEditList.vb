@@ -270,7 +270,7 @@ Public Class uctBaseFormGridViewEditList
 
     End Sub
 
-    Protected Overridable Sub dgvMain_SelectedIndexChanged(ByVal sender As Object, _
+    Protected Overridable Sub dgvMain_SelectionChanged(ByVal sender As Object, _
                 ByVal e As System.EventArgs) Handles dgvMain.SelectionChanged
 
         ' Guards against re-entry: the SelectRow calls made while handling a selection change
