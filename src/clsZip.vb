@@ -38,11 +38,11 @@ Public Class clsZip
     Public Shared Sub ZipFiles(ByVal a_files As List(Of String), ByVal a_destinationFileName As String, Optional ByVal a_password As String = "")
 
         ' FileMode.Create truncates an existing archive of the same name.
-        Dim uncompressedFileStream As New FileStream(a_destinationFileName, FileMode.Create)
+        Dim compressedFileStream As New FileStream(a_destinationFileName, FileMode.Create)
         Dim zipStream As ZipOutputStream
         Dim b_onError As Boolean
 
-        zipStream = New ZipOutputStream(uncompressedFileStream)
+        zipStream = New ZipOutputStream(compressedFileStream)
         b_onError = False
 
         Try
@@ -64,7 +64,7 @@ Public Class clsZip
 
                 ' Read access only, so a read-only file or one that is open for reading is taken
                 ' too. Using closes the file even when the copy fails.
-                Using compressedFileStream As FileStream = File.OpenRead(s_file)
+                Using uncompressedFileStream As FileStream = File.OpenRead(s_file)
                     'define new zip file entry based on stream 
                     Dim zipEntry As New ZipEntry(Path.GetFileName(s_file))
                     ' Entries are marked encrypted exactly when a password was set on the stream.
@@ -74,7 +74,7 @@ Public Class clsZip
                     'add an entry
                     zipStream.PutNextEntry(zipEntry)
                     'copy source data into zip stream, converting it to the zip file
-                    CopyStream(compressedFileStream, zipStream)
+                    CopyStream(uncompressedFileStream, zipStream)
                 End Using
                 zipStream.CloseEntry()
 
@@ -89,7 +89,7 @@ Public Class clsZip
             ' closed before the delete below so the partial file is no longer held open.
             zipStream.Finish()
             zipStream.Close()
-            uncompressedFileStream.Close()
+            compressedFileStream.Close()
             'cleanup invalid file
             If b_onError Then
                 ' On failure the partly written archive is removed, so no truncated zip is
