@@ -194,7 +194,7 @@ Public MustInherit Class clsDatabase
 
       clsJALDANIX.ShowErrorForm(sMessage, a_moduleName, sTitle, nErrorMode)
     Catch ex As Exception
-      clsJALDANIX.LogError("Error in clsDatabasePostgreSQL.ShowLastError: " & ex.Message)
+      clsJALDANIX.LogError("Error in clsDatabase.ShowLastError: " & ex.Message)
     End Try
   End Sub
 

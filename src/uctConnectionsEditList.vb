@@ -25,8 +25,8 @@ Public Class uctConnectionsEditList
   'Spread Columns
   Public Enum GridColumns
     ''' <summary>
-    ''' These are grid column indexes. They must match the column order of the SELECT at 618 and of
-    ''' sbFieldList at 794.
+    ''' These are grid column indexes. They must match the column order of the SELECT in
+    ''' uct_Retrieve and of sbFieldList in uct_SaveRecord.
     ''' </summary>
     connection_id = 0
     connection_description = 1
@@ -781,8 +781,8 @@ Public Class uctConnectionsEditList
       End If
 
       sMessage = ""
-      ' The ID comes from the grid's current row. After an insert, that row is the new one
-      ' selected at 822.
+      ' The ID comes from the grid's current row. After an insert, that row is the new one that
+      ' uct_SaveRecord selected.
       If g_frmMain.ConnectToDatabase(GetCurrentGridValue(GridColumns.connection_id), sMessage) Then
         ' The host form closes only when the connection succeeds.
         Me.ParentForm.Close()
