@@ -342,8 +342,7 @@ Partial Public Class clsDatabasePostgreSQL
             End If
 
             ErrorHandlerPrivate(ex, "GetDataTable", a_sql)
-            rowCount = -1
-            Return rowCount
+            Return -1
 
         Finally
 
@@ -394,8 +393,7 @@ Partial Public Class clsDatabasePostgreSQL
 
         Catch ex As Exception
             ErrorHandlerPrivate(ex, "GetDataTableUpdatable", a_sql)
-            rowCount = -1
-            Return rowCount
+            Return -1
 
         Finally
 
