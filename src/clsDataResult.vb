@@ -502,12 +502,12 @@ Public Class clsDataResult
 
             Dim columns As Integer = m_dataTable.Columns.Count
             Dim returnStringArray(columns - 1) As String
-            Dim count As Integer
+            Dim column As Integer
 
-            For count = 0 To columns - 1
+            For column = 0 To columns - 1
 
                 ' Values go through Item, so nulls become empty strings.
-                returnStringArray(count) = Me.Item(a_rowNumber, count)
+                returnStringArray(column) = Me.Item(a_rowNumber, column)
 
             Next
 

@@ -586,11 +586,11 @@ Public Class clsDatabaseSqlClient
                     ' Trap DTPropery object crash
                     If CStr(schemaTable.Rows(0).Item(2)) = "dtproperties" Then Continue For
 
-                    Dim rowCount As Integer
-                    For rowCount = 0 To schemaTable.Rows.Count - 1
+                    Dim columnIndex As Integer
+                    For columnIndex = 0 To schemaTable.Rows.Count - 1
 
                         'get
-                        a_schema.Add(CStr(schemaTable.Rows(rowCount).Item(2)), CStr(schemaTable.Rows(rowCount).Item(3)))
+                        a_schema.Add(CStr(schemaTable.Rows(columnIndex).Item(2)), CStr(schemaTable.Rows(columnIndex).Item(3)))
 
                     Next
 

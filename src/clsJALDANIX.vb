@@ -477,7 +477,7 @@ Public Class clsJALDANIX
 #Region "Measuring Test"
     Public Shared Function GetWrappedText(ByVal a_text As String, ByVal a_width As Integer, ByRef a_drawFont As Font, Optional ByRef a_height As Single = 0, Optional ByVal a_getSumOfLineHeight As Boolean = True, Optional ByVal a_addWrapChars As String = "") As String
         Dim l_sb As StringBuilder
-        Dim l_lineCount As Integer
+        Dim l_lineIndex As Integer
         Dim l_words As StringBuilder
         Dim l_size As New SizeF
         Dim l_lines() As String
@@ -507,8 +507,8 @@ Public Class clsJALDANIX
             Else
                 l_lines = Strings.Split(a_text, vbCrLf)
                 a_text = ""
-                For l_lineCount = 0 To l_lines.GetUpperBound(0)
-                    l_wordArray = Strings.Split(l_lines(l_lineCount), " ")
+                For l_lineIndex = 0 To l_lines.GetUpperBound(0)
+                    l_wordArray = Strings.Split(l_lines(l_lineIndex), " ")
                     For l_wordIndex = 0 To l_wordArray.GetUpperBound(0)
                         ' The first word of each line is added without measuring, so a single word
                         ' wider than a_width stays on its own line unbroken.
@@ -557,7 +557,7 @@ Public Class clsJALDANIX
     End Function
 
     Public Shared Function GetStringArrayHeight(ByVal a_array() As String, ByVal a_font As Font) As Single
-        Dim l_lineCount As Integer
+        Dim l_lineIndex As Integer
         Dim l_result As Single
         Try
             If m_drawControl Is Nothing Then
@@ -565,13 +565,13 @@ Public Class clsJALDANIX
                 m_drawGraphics = m_drawControl.CreateGraphics
             End If
             l_result = 0
-            For l_lineCount = 0 To a_array.GetUpperBound(0)
+            For l_lineIndex = 0 To a_array.GetUpperBound(0)
                 ' An empty line is measured with a sample character so that a blank line still
                 ' adds one line height to the total.
-                If a_array(l_lineCount) = "" Then
+                If a_array(l_lineIndex) = "" Then
                     l_result += m_drawGraphics.MeasureString("p", a_font).Height
                 Else
-                    l_result += m_drawGraphics.MeasureString(a_array(l_lineCount), a_font).Height
+                    l_result += m_drawGraphics.MeasureString(a_array(l_lineIndex), a_font).Height
                 End If
             Next
             Return l_result
