@@ -314,9 +314,7 @@ Public Class uctDataGridView
 
         If TypeOf Me.Columns(a_column) Is DataGridViewCheckBoxColumn Then
             If TypeOf a_value Is Boolean Then Return a_value
-            sValue = sValue.Trim.ToUpper
-            Return sValue.StartsWith("T") OrElse sValue.StartsWith("Y") OrElse sValue.StartsWith("X") _
-                        OrElse sValue = "1" OrElse sValue = "-1"
+            Return clsJALDANIX.ValBoolean(sValue)
         End If
 
         If TypeOf Me.Columns(a_column).Tag Is ColumnDataTypes AndAlso _
