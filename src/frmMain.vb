@@ -1086,7 +1086,7 @@ Partial Public Class frmMain
         Dim l_isNew As Boolean = Not clsFile.FileExists(l_fileName)
         Dim l_sql As New List(Of String)
 
-        System.IO.Directory.CreateDirectory(clsFile.CurrentUserWorkingDirectory())
+        clsFile.CreateDirectory(clsFile.CurrentUserWorkingDirectory())
         g_connectionDb = New clsDatabaseSQLite()
         If Not g_connectionDb.OpenDb(l_fileName, "") Then
             g_connectionDb.ShowLastError(Me.Name, "OpenConnectionDatabase", l_fileName)
